@@ -36,6 +36,28 @@ Partial Friend Class frmUpdate
 
     Private _CurrentImageNum As Integer = 0
 
+    Private Sub frmUpdate_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        cmdCancel.Visible = Me.WebStatus.AllowCancel
+        Timer1.Enabled = True
+
+    End Sub
+
+    ''' <summary>
+    ''' Steps the dots one frame and repaints; once Cancel has been called the window closes.
+    ''' </summary>
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        If Me._Cancel Then
+            Timer1.Enabled = False
+            Me.Close()
+            Exit Sub
+        End If
+        _CurrentImageNum += 1
+        Me.Invalidate()
+
+    End Sub
+
     ''' <summary>
     ''' Runs on every paint and reads WebStatus each time, so WebStatus must be assigned before the
     ''' form is first painted. Each label property is copied only when it differs, because this
