@@ -1,17 +1,13 @@
 #!/usr/bin/env bash
-# Builds every part in All.sln and runs each part's xunit tests under Mono.
-# Needs an X display for the forms; without DISPLAY it starts Xvfb on :99.
+# Builds every part in All.sln and runs each part's xunit tests under Mono, with the stand-ins of
+# stubs/ in place (stubs/run.sh: the stub web server, xdg-open, an X display).
 set -u
 cd "$(dirname "$0")"
-dotnet build All.sln -nologo -v q || exit 1
-if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
-    XVFB=$!
-    trap 'kill $XVFB 2>/dev/null' EXIT
-    export DISPLAY=:99
-    sleep 1
+if [ "${1:-}" != "--run" ]; then
+    dotnet build All.sln -nologo -v q || exit 1
+    export STUB_LOGS=$(mktemp -d)
+    exec stubs/run.sh "$0" --run
 fi
-export MONO_IOMAP=all
 RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 passed=0; failed=0; status=0
 for dll in */tests/bin/Debug/net48/*.Tests.dll; do

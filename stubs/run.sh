@@ -1,0 +1,21 @@
+#!/usr/bin/env bash
+# Runs a command with the stand-ins of stubs/ in place: the stub web server on 127.0.0.1 (reached
+# through http_proxy, so the vendor URLs in the code stay as written), the xdg-open stand-in on
+# PATH, and an X display (Xvfb on :99 when there is none). Logs go to $STUB_LOGS (stubs/logs).
+# Usage: stubs/run.sh COMMAND [ARGS...]   (stubs/StubServer is built by dotnet build All.sln)
+here=$(cd "$(dirname "$0")" && pwd)
+export STUB_PORT=${STUB_PORT:-8642}
+export STUB_LOGS=${STUB_LOGS:-$here/logs}
+mkdir -p "$STUB_LOGS"
+mono "$here/StubServer/bin/Debug/net48/StubServer.exe" "$STUB_PORT" "$STUB_LOGS" >> "$STUB_LOGS/server.log" 2>&1 &
+server=$!
+if [ -z "${DISPLAY:-}" ]; then
+    Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+    xvfb=$!
+    export DISPLAY=:99
+fi
+trap 'kill $server ${xvfb:-} 2>/dev/null' EXIT
+export http_proxy=http://127.0.0.1:$STUB_PORT no_proxy=127.0.0.1,localhost
+export PATH="$here/bin:$PATH" MONO_IOMAP=all
+for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$STUB_PORT) 2>/dev/null && break; sleep 0.1; done
+"$@"
