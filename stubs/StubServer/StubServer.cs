@@ -121,7 +121,7 @@ static class StubServer
         var report = new StringBuilder("---------- " + DateTime.Now.ToString("s") + "\n");
         foreach (string field in new[] { "Name", "Message", "Function", "Data" })
         {
-            if (form[field] == null) return new Reply("Error: the report has no " + field + " field.");
+            if (string.IsNullOrEmpty(form[field])) return new Reply("Error: the report has no " + field + ".");
             report.Append(field + ": " + form[field] + "\n");
         }
         lock (LogLock) File.AppendAllText(Path.Combine(Logs, "errors.log"), report.ToString());
