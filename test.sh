@@ -5,6 +5,7 @@ set -u
 cd "$(dirname "$0")"
 if [ "${1:-}" != "--run" ]; then
     dotnet build All.sln -nologo -v q || exit 1
+    make -s -C stubs/native || exit 1
     export STUB_LOGS=$(mktemp -d)
     exec stubs/run.sh "$0" --run
 fi

@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Runs a command with the stand-ins of stubs/ in place: the stub web server on 127.0.0.1 (reached
 # through http_proxy, so the vendor URLs in the code stay as written), the xdg-open stand-in on
-# PATH, and an X display (Xvfb on :99 when there is none). Logs go to $STUB_LOGS (stubs/logs).
-# Usage: stubs/run.sh COMMAND [ARGS...]   (stubs/StubServer is built by dotnet build All.sln)
+# PATH, the Windows DLL stand-ins of stubs/native on LD_LIBRARY_PATH, and an X display (Xvfb on :99 when there is none). Logs go to $STUB_LOGS (stubs/logs).
+# Usage: stubs/run.sh COMMAND [ARGS...]   (test.sh builds stubs/StubServer and stubs/native)
 here=$(cd "$(dirname "$0")" && pwd)
 export STUB_PORT=${STUB_PORT:-8642}
 export STUB_LOGS=${STUB_LOGS:-$here/logs}
@@ -16,6 +16,6 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 trap 'kill $server ${xvfb:-} 2>/dev/null' EXIT
 export http_proxy=http://127.0.0.1:$STUB_PORT no_proxy=127.0.0.1,localhost
-export PATH="$here/bin:$PATH" MONO_IOMAP=all
+export PATH="$here/bin:$PATH" MONO_IOMAP=all LD_LIBRARY_PATH="$here/native${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$STUB_PORT) 2>/dev/null && break; sleep 0.1; done
 "$@"

@@ -9,8 +9,9 @@ Public Class ProgressBar
 #Region " CODE "
 #Region " Draw Control "
     Private Sub ProgressBar_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        ' Nothing is painted while the control is hidden.
-        If Not Visible Then Exit Sub
+        ' Nothing is painted while the control is hidden, or while it is too small for the
+        ' outline rectangle (Mono gives an unsized control 1 x 1 pixels and paints it).
+        If Not Visible OrElse Width < 2 OrElse Height < 2 Then Exit Sub
         Dim Bar1, Bar2, Remaining As Rectangle
         Dim DrawBar1 As Boolean = True
         Dim DrawBar2 As Boolean = True
