@@ -24,7 +24,6 @@ Partial Public Class frmMain
     Dim PrintPageSettings As New Printing.PageSettings
     Dim _backBuffer As Bitmap
     Dim HasCompleted As Boolean = False
-    Const BramezoAdd As String = "http://www.crawlerads.example/Ad.aspx"
 #Region " Windows Form Designer generated code "
 
     ''' <summary>

@@ -216,7 +216,7 @@ Public Class frmOptions
     Private Sub btnProxy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProxy.Click
 
         'Stores the proxy type
-        Dim PT As ProxyType = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "ProxySetting", Str(ProxyType.Default))
+        Dim PT As ProxyType = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "ProxySetting", Str(ProxyType.Inherit))
         'Stores the actual proxy
         Dim WP As System.Net.WebProxy = Nothing
         ' An empty address leaves WP as Nothing, and no proxy object is built.

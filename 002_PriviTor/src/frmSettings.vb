@@ -1,4 +1,4 @@
-Imports XenoRegKey.RegKey
+Imports BramezoRegKey.RegKey
 Imports Microsoft.Win32
 Public Class frmSettings
 

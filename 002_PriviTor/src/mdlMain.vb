@@ -1,10 +1,10 @@
-Module mdlMain
+Public Module mdlMain
 
     Public StartFile As String = ""
 
-    Friend Declare Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As Int32
-    Friend Declare Function FreeLibrary Lib "kernel32" (ByVal hLibModule As Int32) As Int32
-    Friend Declare Function GetProcAddress Lib "kernel32" (ByVal hModule As Int32, ByVal lpProcName As String) As Int32
+    Friend Declare Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As IntPtr
+    Friend Declare Function FreeLibrary Lib "kernel32" (ByVal hLibModule As IntPtr) As Int32
+    Friend Declare Function GetProcAddress Lib "kernel32" (ByVal hModule As IntPtr, ByVal lpProcName As String) As IntPtr
 
     Public Const AppSettings As String = "SOFTWARE\CydeRex\PriviTor\Settings"
     Public Const AppDataKey As String = "SOFTWARE\CydeRex\PriviTor\Data"
@@ -77,7 +77,7 @@ Module mdlMain
         Dim sCommand As String = UCase(Microsoft.VisualBasic.Command)
         Dim sCS As String = Left(sCommand, 2)
 
-        If sCommand.Length > sCS.Length Then
+        If sCommand.Length >= sCS.Length Then
             If Left(sCS, 1) = "-" Then
                 StartFile = Microsoft.VisualBasic.Right(sCommand, sCommand.Length - 2)
                 StartFile = StartFile.TrimStart(New Char() {" "c})
@@ -92,8 +92,8 @@ Module mdlMain
         End If
     End Function
     Public Function IsDebuggerPresent() As Boolean
-        Dim hMod As Integer = LoadLibrary("kernel32")
-        Dim lProcAddress As Integer = GetProcAddress(hMod, "IsDebuggerPresent")
+        Dim hMod As IntPtr = LoadLibrary("kernel32")
+        Dim lProcAddress As IntPtr = GetProcAddress(hMod, "IsDebuggerPresent")
         Dim tmpbyte(13) As Byte
 
         Runtime.InteropServices.Marshal.Copy(CType(lProcAddress, IntPtr), tmpbyte, 0, tmpbyte.Length)
