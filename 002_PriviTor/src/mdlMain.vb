@@ -236,6 +236,8 @@ Public Module mdlMain
 
         ws.UpdateMessage("Checking versions...")
         System.Windows.Forms.Application.DoEvents()
+        ' Exists was read before the download created the file, so it is read again.
+        fClient.Refresh()
         If fClient.Exists = True Then
             Dim xT As New System.Xml.XmlDocument
             xT.XmlResolver = Nothing
