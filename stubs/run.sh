@@ -14,8 +14,11 @@ if [ -z "${DISPLAY:-}" ]; then
     xvfb=$!
     export DISPLAY=:99
 fi
-trap 'kill $server ${xvfb:-} 2>/dev/null' EXIT
+trap 'kill $server ${xvfb:-} ${program:-} 2>/dev/null' EXIT
+trap 'exit 143' INT TERM
 export http_proxy=http://127.0.0.1:$STUB_PORT no_proxy=127.0.0.1,localhost
 export PATH="$here/bin:$PATH" MONO_IOMAP=all LD_LIBRARY_PATH="$here/native${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$STUB_PORT) 2>/dev/null && break; sleep 0.1; done
-"$@"
+"$@" &
+program=$!
+wait $program
