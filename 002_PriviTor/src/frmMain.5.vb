@@ -264,7 +264,8 @@ Partial Public Class frmMain
         xE = xD.CreateElement("Node")
 
         Dim uui As URLItem = tNode.Tag
-        xE.InnerText = WelviLin.mdlData.BinaryToHex(uui.Data)
+        ' A link not crawled yet has no data, and is saved with none.
+        If uui.Data IsNot Nothing Then xE.InnerText = WelviLin.mdlData.BinaryToHex(uui.Data)
 
         xA = xD.CreateAttribute("Name")
         xA.Value = tNode.Text
@@ -333,9 +334,11 @@ Partial Public Class frmMain
 
         Dim uiItem As New URLItem
         uiItem.URL = xE.Attributes("URL").Value
-        Dim sData As String = xE.InnerText & ""
-        ' Reverses the hex encoding done in CreateElement.
-        uiItem.Data = WelviLin.mdlData.HexToBinary(sData)
+        ' Only the node's own text holds its hex data; InnerText would add that of its children.
+        Dim sData As String = xE.SelectSingleNode("text()")?.Value & ""
+        ' Reverses the hex encoding done in CreateElement; a node saved without data stays
+        ' uncrawled.
+        If sData <> "" Then uiItem.Data = WelviLin.mdlData.HexToBinary(sData)
         tNode.Tag = uiItem
 
         Dim t As TreeNode

@@ -95,7 +95,7 @@ Public Class frmOptions
         chkStripLinks.Checked = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Options", "StripLinks", CStr(True))
 
         Dim tmpString As String = System.IO.Path.Combine(Application.StartupPath, "FileTypes.xml")
-        txtFileType.Text = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Data", "FileTypes", tmpString)
+        txtFileType.Text = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Data", "FileTypes", tmpString)
 
         chkAllowAutoRedirect.Checked = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Options", "AllowAutoRedirect", CStr(True))
         ' CheckedChanged fires only when the value changes, so an unchanged box would leave the
@@ -111,8 +111,8 @@ Public Class frmOptions
         chkDisplayImages.Checked = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Options", "DisplayGraphics", CStr(False))
 
         ' The Settings values are read here but never written by this form.
-        ToolTip.Active = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "ToolTip", CStr(True))
-        Me.cmdHelp.Visible = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "ShowHelp", CStr(True))
+        ToolTip.Active = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ToolTip", CStr(True))
+        Me.cmdHelp.Visible = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ShowHelp", CStr(True))
 
     End Sub
 
@@ -154,7 +154,7 @@ Public Class frmOptions
 
         BramezoRegKey.RegKey.SaveRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Options", "StripLinks", Val(chkStripLinks.Checked))
 
-        BramezoRegKey.RegKey.SaveRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Data", "FileTypes", Me.txtFileType.Text)
+        BramezoRegKey.RegKey.SaveRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Data", "FileTypes", Me.txtFileType.Text)
 
         BramezoRegKey.RegKey.SaveRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Options", "DisplayGraphics", chkDisplayImages.Checked)
 

@@ -180,6 +180,14 @@ Public Class ProgressStatusBar : Inherits StatusBar
 
 
 	''' <summary>
+	''' OnPaint draws the panels itself. Mono's StatusBar also raises DrawItem from its own painting,
+	''' with other panel bounds, and moving the bar between the two repaints it without end, so
+	''' that event is not raised.
+	''' </summary>
+	Protected Overrides Sub OnDrawItem(ByVal sbdevent As StatusBarDrawItemEventArgs)
+	End Sub
+
+	''' <summary>
 	''' Draws one panel. The bar panel gets its border and moves the embedded progress bar. The text
 	''' panel gets vertically centred text.
 	''' </summary>

@@ -1,0 +1,176 @@
+Imports System.IO
+Imports System.Net
+Imports System.Reflection
+Imports System.Text
+Imports Microsoft.Win32
+Imports PriviTor
+
+' Runs the tree, crawling and file jobs through frmMain's own code against a small local site.
+' frmMain is disposed, never closed: its Closed handler ends the process.
+Public Class ProjectTests
+
+    ' One site for the whole run: a closed HttpListener can keep Mono's next one from answering.
+    Private Shared ReadOnly Site As New HttpListener()
+    Private Shared ReadOnly Root As String = "http://127.0.0.1:" & New Random().Next(30000, 40000) & "/"
+    Private Shared ReadOnly Pages As New Dictionary(Of String, Tuple(Of String, Byte()))
+
+    Shared Sub New()
+        Pages("/dir/index.htm") = Tuple.Create("text/html", Encoding.ASCII.GetBytes(
+            "<html><body><a href=""" & Root & "abs.htm"">abs</a> <a href=""rel.htm"">rel</a> <a href=""../up.htm"">up</a> " &
+            "<a href=""/top.htm"">top</a> <a href='single.htm'>single</a> <a href=unquoted.htm title=u>unquoted</a> " &
+            "<img src=""pic.png""> <a href=""rel.htm"">again</a></body></html>"))
+        Using image As New Bitmap(4, 4), png As New MemoryStream()
+            image.Save(png, Imaging.ImageFormat.Png)
+            Pages("/dir/pic.png") = Tuple.Create("image/png", png.ToArray())
+        End Using
+        Site.Prefixes.Add(Root)
+        Site.Start()
+        Dim worker As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
+        worker.Start()
+    End Sub
+
+    Public Sub New()
+        Using options As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\BramezoSystems\PriviTor\Options")
+            options.SetValue("StripLinks", "True")
+            options.SetValue("AllowAutoRedirect", "True")
+            options.SetValue("Timeout", 10000)
+            options.SetValue("DisplayGraphics", "False")
+        End Using
+        Using data As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\CydeRex\PriviTor\Data")
+            data.SetValue("FileTypes", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FileTypes.xml"))
+        End Using
+    End Sub
+
+    Private Shared Sub Serve()
+        Do
+            Dim context As HttpListenerContext = Site.GetContext()
+            Dim page As Tuple(Of String, Byte()) = Nothing
+            If Pages.TryGetValue(context.Request.Url.AbsolutePath, page) Then
+                context.Response.ContentType = page.Item1
+                context.Response.OutputStream.Write(page.Item2, 0, page.Item2.Length)
+            Else
+                context.Response.StatusCode = 404
+            End If
+            context.Response.Close()
+        Loop
+    End Sub
+
+    Private Shared Function Node(ByVal name As String, ByVal url As String, Optional ByVal data As Byte() = Nothing) As TreeNode
+        Return New TreeNode(name) With {.Tag = New mdlMain.URLItem With {.URL = url, .Data = If(data, {CByte(1)}), .ContentType = "text/html", .ProxyType = mdlMain.ProxyType.Inherit}}
+    End Function
+
+    Private Shared Function Url(ByVal n As TreeNode) As String
+        Return CType(n.Tag, mdlMain.URLItem).URL
+    End Function
+
+    Private Shared Function Names(ByVal nodes As TreeNodeCollection) As String
+        Return String.Join(",", nodes.Cast(Of TreeNode).Select(Function(n) n.Text & If(n.Nodes.Count > 0, "(" & Names(n.Nodes) & ")", "")))
+    End Function
+
+    Private Function Crawled(ByVal main As frmMain) As TreeNode
+        Dim page As New TreeNode("index") With {.Tag = New mdlMain.URLItem With {.URL = Root & "dir/index.htm", .ProxyType = mdlMain.ProxyType.Inherit}}
+        main.tvwList.Nodes.Add(page)
+        Assert.True(main.CrawlPage(page))
+        Return page
+    End Function
+
+    <Fact>
+    Public Sub CrawlingShowsThePageAndAddsEachLinkOnceResolved()
+        Using main As New frmMain()
+            main.Show()
+            Dim page As TreeNode = Crawled(main)
+            Assert.StartsWith("<html><body><a href=", main.txtData.Text)
+            Dim links As String() = page.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text & "=" & Url(n)).ToArray()
+            Assert.Equal({Root & "abs.htm=" & Root & "abs.htm",
+                          "rel.htm=" & Root & "dir/rel.htm",
+                          "../up.htm=" & Root & "dir/../up.htm",
+                          "top.htm=" & Root & "dir/top.htm",
+                          "single.htm=" & Root & "dir/single.htm",
+                          "unquoted.htm=" & Root & "dir/unquoted.htm",
+                          "pic.png=" & Root & "dir/pic.png"}, links)
+
+            Dim picture As TreeNode = page.Nodes(6)
+            main.tvwList.SelectedNode = picture
+            Assert.Equal("image/png" & vbCrLf & "To view images, change your options in the options menu.", main.txtData.Text)
+
+            Using answer As New AutoAnswer(DialogResult.OK)
+                Assert.False(main.CrawlPage(page.Nodes(1)))
+                Assert.Equal({"The remote server returned an error: (404) Not Found."}, answer.Seen)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveThenOpenGivesTheSameTreeAndData()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "project" & Guid.NewGuid().ToString("N") & ".xcl")
+        IO.File.WriteAllText(file, "<Node Name=""index"" URL=""" & Root & "dir/index.htm""></Node>")
+        Dim saved As String
+        Using main As New frmMain()
+            main.Show()
+            main.OpenFile(file)
+            Assert.True(main.CrawlPage(main.tvwList.Nodes(0)))
+            main.mnuFileSave.PerformClick()
+            saved = Names(main.tvwList.Nodes)
+        End Using
+        Using main As New frmMain()
+            main.Show()
+            main.OpenFile(file)
+            Assert.Equal(saved, Names(main.tvwList.Nodes))
+            Dim page As TreeNode = main.tvwList.Nodes(0)
+            Assert.Equal(Pages("/dir/index.htm").Item2, CType(page.Tag, mdlMain.URLItem).Data)
+            Assert.Equal(Root & "dir/rel.htm", Url(page.Nodes(1)))
+            Assert.Null(CType(page.Nodes(1).Tag, mdlMain.URLItem).Data)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PromoteDemoteAndTheMovesRearrangeTheTree()
+        Using main As New frmMain()
+            main.Show()
+            Dim a As TreeNode = Node("A", "http://a/"), b As TreeNode = Node("B", "http://b/"), c As TreeNode = Node("C", "http://c/"), d As TreeNode = Node("D", "http://d/")
+            a.Nodes.AddRange({b, c})
+            main.tvwList.Nodes.AddRange({a, d})
+
+            main.tvwList.SelectedNode = b
+            main.tsbPromote.PerformClick()
+            Assert.Equal("A(C),D,B", Names(main.tvwList.Nodes))
+            main.tsbMoveUp.PerformClick()
+            Assert.Equal("A(C),B,D", Names(main.tvwList.Nodes))
+            main.tsbDemote.PerformClick()
+            Assert.Equal("A(C,B),D", Names(main.tvwList.Nodes))
+            Assert.Same(b, main.tvwList.SelectedNode)
+            main.tsbMoveUp.PerformClick()
+            Assert.Equal("A(B,C),D", Names(main.tvwList.Nodes))
+            main.tsbMoveUp.PerformClick()
+            Assert.Equal("A(B,C),D", Names(main.tvwList.Nodes))
+            main.tsbMoveDown.PerformClick()
+            main.tsbMoveDown.PerformClick()
+            Assert.Equal("A(C,B),D", Names(main.tvwList.Nodes))
+            main.tvwList.SelectedNode = a
+            main.tsbDemote.PerformClick()
+            Assert.Equal("A(C,B),D", Names(main.tvwList.Nodes))
+            main.tsbPromote.PerformClick()
+            Assert.Equal("A(C,B),D", Names(main.tvwList.Nodes))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AdDataCountsWordsAndArraySorterOrdersByCount()
+        Using main As New frmMain()
+            Dim adData As MethodInfo = GetType(frmMain).GetMethod("AdData", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim words As String(,) = CType(adData.Invoke(main, {"<p>The cat, the dog; a THE=cat" & vbCrLf & "dog dog</p>"}), String(,))
+            Assert.Equal(10, UBound(words, 2))
+            Assert.Equal({"the", "3"}, {words(0, 0), words(1, 0)})
+            Assert.Equal({"dog", "3"}, {words(0, 1), words(1, 1)})
+            Assert.Equal({"1", "1"}, {words(1, 2), words(1, 3)})
+            Assert.Equal({"cat", "cat,"}, {words(0, 2), words(0, 3)}.OrderBy(Function(w) w))
+            Assert.Null(words(0, 4))
+
+            Dim counts As String(,) = {{"a", "b", "c", "d"}, {"2", "10", "2", "7"}}
+            main.ArraySorter(counts)
+            Assert.Equal({"b", "d", "c", "a"}, {counts(0, 0), counts(0, 1), counts(0, 2), counts(0, 3)})
+            Assert.Equal({"10", "7", "2", "2"}, {counts(1, 0), counts(1, 1), counts(1, 2), counts(1, 3)})
+        End Using
+    End Sub
+
+End Class
