@@ -123,6 +123,30 @@ Public Class ProjectTests
         End Using
     End Sub
 
+    Private Shared Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+
+    <Fact>
+    Public Sub ExportWritesTheSelectedPagesBytes()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "export" & Guid.NewGuid().ToString("N") & ".htm")
+        Using main As New frmMain()
+            main.Show()
+            Dim page As TreeNode = Crawled(main)
+            main.tvwList.SelectedNode = page
+            ' The file name is typed into the save dialog and its Save button clicked.
+            Using answer As New AutoAnswer(DialogResult.None, Sub(dialog As Form)
+                                                                  Controls(dialog).OfType(Of ComboBox).First(Function(c) c.Text = "index.htm").Text = file
+                                                                  Controls(dialog).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+                                                              End Sub)
+                main.mnuFileExport.PerformClick()
+                Assert.Single(answer.Seen)
+            End Using
+            Assert.Equal(file & " saved!", main.sstMain.Text)
+        End Using
+        Assert.Equal(Pages("/dir/index.htm").Item2, IO.File.ReadAllBytes(file))
+    End Sub
+
     <Fact>
     Public Sub PromoteDemoteAndTheMovesRearrangeTheTree()
         Using main As New frmMain()

@@ -4,7 +4,8 @@ Imports System.Reflection
 ''' <summary>
 ''' Answers the modal dialogs that the code under test opens (message boxes and forms shown with
 ''' ShowDialog): it records each one (a message box by its text, a form by its name), lets the
-''' test look at it on its own thread, and closes it with the given answer.
+''' test look at it (or work it) on its own thread, and closes it with the given answer, unless
+''' that is None.
 ''' </summary>
 Public Class AutoAnswer
     Implements IDisposable
@@ -48,7 +49,7 @@ Public Class AutoAnswer
             Seen.Add(If(text Is Nothing, f.Name, CStr(text.GetValue(f))))
         End SyncLock
         If _Inspect IsNot Nothing Then _Inspect(f)
-        f.DialogResult = _Answer
+        If _Answer <> DialogResult.None Then f.DialogResult = _Answer
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
