@@ -148,6 +148,31 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub AddTakesTheUrlDialogsValuesAndRefusesAMalformedUrl()
+        Using main As New frmMain()
+            main.Show()
+            For Each entry As String() In {New String() {"Example", "http://www.example.com/"}, New String() {"Broken", "http//nowhere"}}
+                Using answer As New AutoAnswer(DialogResult.OK, Sub(dialog As Form)
+                                                                    If dialog.Name <> "frmURL" Then Return
+                                                                    dialog.Controls.Find("txtDisplayName", True)(0).Text = entry(0)
+                                                                    dialog.Controls.Find("txtURL", True)(0).Text = entry(1)
+                                                                    CType(dialog.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                                                End Sub)
+                    main.tvwList.SelectedNode = Nothing
+                    main.mnuProjectAdd.PerformClick()
+                    AutoAnswer.Pump(Function() answer.Seen.Count = If(entry(0) = "Broken", 2, 1), 3000)
+                    Assert.Equal("frmURL", answer.Seen(0))
+                    If entry(0) = "Broken" Then Assert.Equal("Invalid URI: The format of the URI could not be determined.", answer.Seen(1))
+                End Using
+            Next
+            Assert.Equal("Example", Names(main.tvwList.Nodes))
+            Dim added As mdlMain.URLItem = CType(main.tvwList.Nodes(0).Tag, mdlMain.URLItem)
+            Assert.Equal("http://www.example.com/", added.URL)
+            Assert.StartsWith("PriviTor  v1.0.", added.BrowserID)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PromoteDemoteAndTheMovesRearrangeTheTree()
         Using main As New frmMain()
             main.Show()
