@@ -52,8 +52,15 @@ Public Class AutoAnswer
         If _Answer <> DialogResult.None Then f.DialogResult = _Answer
     End Sub
 
+    ''' <summary>
+    ''' Also disposes the dialogs it answered, here on the test's thread: a closed dialog left to
+    ''' its finalizer makes Mono lay out its owner from the finalizer thread.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         _Timer.Dispose()
+        For Each f As Form In _Done
+            f.Dispose()
+        Next
     End Sub
 
 End Class
