@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Runs a command with the stand-ins of stubs/ in place: the stub web server on 127.0.0.1 (reached
 # through http_proxy, so the vendor URLs in the code stay as written), the xdg-open stand-in on
-# PATH, the Windows DLL stand-ins of stubs/native on LD_LIBRARY_PATH, and an X display (Xvfb on :99 when there is none). Logs go to $STUB_LOGS (stubs/logs).
+# PATH, the Windows DLL stand-ins of stubs/native on LD_LIBRARY_PATH, and an X display (Xvfb on
+# :99 with xcompmgr when there is none). Logs go to $STUB_LOGS (stubs/logs).
 # Usage: stubs/run.sh COMMAND [ARGS...]   (test.sh builds stubs/StubServer and stubs/native)
 here=$(cd "$(dirname "$0")" && pwd)
 export STUB_PORT=${STUB_PORT:-8642}
@@ -13,8 +14,11 @@ if [ -z "${DISPLAY:-}" ]; then
     Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
     xvfb=$!
     export DISPLAY=:99
+    # A compositing manager, so that window opacity (the splash fade) takes effect.
+    sleep 0.5; xcompmgr -n >/dev/null 2>&1 &
+    xcompmgr=$!
 fi
-trap 'kill $server ${xvfb:-} ${program:-} 2>/dev/null' EXIT
+trap 'kill $server ${xvfb:-} ${xcompmgr:-} ${program:-} 2>/dev/null' EXIT
 trap 'exit 143' INT TERM
 export http_proxy=http://127.0.0.1:$STUB_PORT no_proxy=127.0.0.1,localhost
 export PATH="$here/bin:$PATH" MONO_IOMAP=all LD_LIBRARY_PATH="$here/native${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
