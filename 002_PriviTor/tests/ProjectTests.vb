@@ -173,6 +173,83 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub EditChangesTheNodeAndDeleteRemovesItOnlyAfterYes()
+        Using main As New frmMain()
+            main.Show()
+            Dim a As TreeNode = Node("A", "http://a.example/")
+            main.tvwList.Nodes.Add(a)
+            main.tvwList.SelectedNode = a
+            Using answer As New AutoAnswer(DialogResult.OK, Sub(dialog As Form)
+                                                                If dialog.Name <> "frmURL" Then Return
+                                                                Assert.Equal("http://a.example/", dialog.Controls.Find("txtURL", True)(0).Text)
+                                                                dialog.Controls.Find("txtDisplayName", True)(0).Text = "Renamed"
+                                                                dialog.Controls.Find("txtURL", True)(0).Text = "http://b.example/page.htm"
+                                                                CType(dialog.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                                            End Sub)
+                main.tsbEdit.PerformClick()
+            End Using
+            Assert.Equal("Renamed", a.Text)
+            Assert.Equal("http://b.example/page.htm", Url(a))
+
+            Using answer As New AutoAnswer(DialogResult.No)
+                main.tsbDelete.PerformClick()
+                Assert.Equal({"Are you certain you want to delete the URL, 'http://b.example/page.htm?'"}, answer.Seen)
+            End Using
+            Assert.Equal(1, main.tvwList.Nodes.Count)
+            Using answer As New AutoAnswer(DialogResult.Yes)
+                main.tsbDelete.PerformClick()
+            End Using
+            Assert.Equal(0, main.tvwList.Nodes.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FindSelectsEachMatchThenSaysThereAreNoMore()
+        Using main As New frmMain()
+            main.Show()
+            Dim page As TreeNode = Node("page", "http://a.example/", Encoding.ASCII.GetBytes("one Two two, Twofold"))
+            main.tvwList.Nodes.Add(page)
+            main.tvwList.SelectedNode = page
+            main.mnuEditFind.PerformClick()
+            Dim find As Form = Application.OpenForms.Cast(Of Form).First(Function(f) f.Name = "frmFind")
+            find.Controls.Find("txtFind", True)(0).Text = "Two"
+            CType(find.Controls.Find("chkMatchCase", True)(0), CheckBox).Checked = True
+            CType(find.Controls.Find("chkMatchWholeWword", True)(0), CheckBox).Checked = True
+            Dim findNext As Button = CType(find.Controls.Find("btnFind", True)(0), Button)
+            findNext.PerformClick()
+            Assert.Equal({4, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
+            Using answer As New AutoAnswer(DialogResult.OK)
+                findNext.PerformClick()
+                Assert.Equal({"There are no more results that meet this criteria."}, answer.Seen)
+            End Using
+            find.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ViewTogglesAreSavedOnClosingAndRestoredOnTheNextStart()
+        Dim closing As MethodInfo = GetType(Form).GetMethod("OnClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim toggled As Boolean
+        Using main As New frmMain()
+            main.Show()
+            toggled = Not main.mnuViewToolbar.Checked
+            main.mnuViewToolbar.PerformClick()
+            main.mnuViewWordWrap.PerformClick()
+            Assert.Equal(toggled, main.pnlURL.Visible)
+            closing.Invoke(main, {New ComponentModel.CancelEventArgs()})
+            toggled = main.mnuViewWordWrap.Checked
+        End Using
+        Using main As New frmMain()
+            main.Show()
+            Assert.Equal(toggled, main.mnuViewWordWrap.Checked)
+            Assert.Equal(toggled, main.txtData.WordWrap)
+            main.mnuViewToolbar.PerformClick()
+            main.mnuViewWordWrap.PerformClick()
+            closing.Invoke(main, {New ComponentModel.CancelEventArgs()})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PromoteDemoteAndTheMovesRearrangeTheTree()
         Using main As New frmMain()
             main.Show()
