@@ -227,6 +227,23 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub CutAndPasteMoveTheSelectedPageText()
+        Using main As New frmMain()
+            main.Show()
+            Dim page As TreeNode = Node("page", "http://a.example/", Encoding.ASCII.GetBytes("alpha beta"))
+            main.tvwList.Nodes.Add(page)
+            main.tvwList.SelectedNode = page
+            main.mnuEditSelectAll.PerformClick()
+            Assert.Equal(10, main.txtData.SelectionLength)
+            main.mnuEditCut.PerformClick()
+            Assert.Equal("", main.txtData.Text)
+            main.mnuEditPaste.PerformClick()
+            main.mnuEditPaste.PerformClick()
+            Assert.StartsWith("alpha betaalpha beta", main.txtData.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ViewTogglesAreSavedOnClosingAndRestoredOnTheNextStart()
         Dim closing As MethodInfo = GetType(Form).GetMethod("OnClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim toggled As Boolean
@@ -247,6 +264,38 @@ Public Class ProjectTests
             main.mnuViewWordWrap.PerformClick()
             closing.Invoke(main, {New ComponentModel.CancelEventArgs()})
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintSendsEveryPageOfTheTextToThePrinter()
+        ' The printer is the cups-pdf queue that stubs/run.sh sets up: each job becomes a PDF in ~/PDF.
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
+        Dim before As String() = If(Directory.Exists(folder), Directory.GetFiles(folder), {})
+        Dim content As String = String.Join(vbCrLf, Enumerable.Range(1, 150).Select(Function(i) "Line " & i & " of the page data"))
+        Using main As New frmMain()
+            main.Show()
+            Dim page As TreeNode = Node("page", "http://a.example/", Encoding.ASCII.GetBytes(content))
+            main.tvwList.Nodes.Add(page)
+            main.tvwList.SelectedNode = page
+            Using answer As New AutoAnswer(DialogResult.None, Sub(dialog As Form) Controls(dialog).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick())
+                main.mnuFilePrint.PerformClick()
+            End Using
+            Assert.Equal(content, main.txtData.Text)
+            ' Mono's preview leaves its own controller on the document, so it comes after printing.
+            Using answer As New AutoAnswer(DialogResult.Cancel)
+                main.mnuFilePrintPreview.PerformClick()
+                Assert.Single(answer.Seen)
+            End Using
+            Assert.Equal(content, main.txtData.Text)
+        End Using
+        Dim printed As String = Nothing
+        Assert.True(AutoAnswer.Pump(Function()
+                                        printed = If(Directory.Exists(folder), Directory.GetFiles(folder).Except(before).FirstOrDefault(), Nothing)
+                                        Return printed IsNot Nothing AndAlso New FileInfo(printed).Length > 0
+                                    End Function, 30000))
+        Threading.Thread.Sleep(1000)
+        Dim pages As Integer = System.Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(printed, Encoding.ASCII), "/Type\s*/Page[^s]").Count
+        Assert.True(pages >= 2, pages & " pages")
     End Sub
 
     <Fact>
