@@ -299,6 +299,34 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub DraggingANodeOntoAnotherMakesItItsChild()
+        ' The drag is replayed as the system delivers it: enter, over the target node, drop.
+        Dim raise As Action(Of Control, String, DragEventArgs) = Sub(tree, name, e) GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {e})
+        Using main As New frmMain()
+            main.Show()
+            Dim a As TreeNode = Node("A", "http://a/"), b As TreeNode = Node("B", "http://b/")
+            main.tvwList.Nodes.AddRange({a, b})
+            Application.DoEvents()
+            Dim over As Func(Of TreeNode, DragEventArgs) = Function(target)
+                                                             Dim at As Point = main.tvwList.PointToScreen(New Point(target.Bounds.Left + 2, target.Bounds.Top + 2))
+                                                             Return New DragEventArgs(New DataObject(b), 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.None)
+                                                         End Function
+            raise(main.tvwList, "OnDragEnter", over(a))
+            Dim onA As DragEventArgs = over(a)
+            raise(main.tvwList, "OnDragOver", onA)
+            Assert.Equal(DragDropEffects.Move, onA.Effect)
+            raise(main.tvwList, "OnDragDrop", onA)
+            Assert.Equal("A(B)", Names(main.tvwList.Nodes))
+            Assert.Same(b, main.tvwList.SelectedNode)
+
+            main.tvwList.SelectedNode = Nothing
+            Dim onItself As DragEventArgs = over(b)
+            raise(main.tvwList, "OnDragOver", onItself)
+            Assert.Equal(DragDropEffects.None, onItself.Effect)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PromoteDemoteAndTheMovesRearrangeTheTree()
         Using main As New frmMain()
             main.Show()
