@@ -45,12 +45,6 @@ Public Class CompletionCombo
                 Return m_Owner.BaseItems.Count
             End Get
         End Property
-
-        Default Public ReadOnly Property Items(ByVal index As Integer) As Item
-            Get
-                Return CType(m_Owner.BaseItems(index), Item)
-            End Get
-        End Property
     End Class
 
     Private ReadOnly m_Items As ItemCollection
