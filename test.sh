@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Builds every part in All.sln and runs each part's xunit tests under Mono, with the stand-ins of
-# stubs/ in place (stubs/run.sh: the stub web server, xdg-open, an X display).
+# stubs/ in place (stubs/run.sh: the stub web server, an X display).
 set -u
 cd "$(dirname "$0")"
 if [ "${1:-}" != "--run" ]; then

@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Runs a command with the stand-ins of stubs/ in place: the stub web server on 127.0.0.1 (reached
-# through http_proxy, so the vendor URLs in the code stay as written), the xdg-open stand-in on
-# PATH, the Windows DLL stand-ins of stubs/native on LD_LIBRARY_PATH, and an X display (Xvfb on
-# :99 with xcompmgr when there is none), and CUPS with a PDF printer. Logs go to $STUB_LOGS
+# through http_proxy, so the vendor URLs in the code stay as written), the Windows DLL stand-ins
+# of stubs/native on LD_LIBRARY_PATH, and an X display (Xvfb on :99 with xcompmgr when there is
+# none), and CUPS with a PDF printer. Logs go to $STUB_LOGS
 # (stubs/logs).
 # Usage: stubs/run.sh COMMAND [ARGS...]   (test.sh builds stubs/StubServer and stubs/native)
 here=$(cd "$(dirname "$0")" && pwd)
@@ -32,7 +32,7 @@ fi
 trap 'kill $server ${xvfb:-} ${xcompmgr:-} ${cups:-} ${program:-} 2>/dev/null' EXIT
 trap 'exit 143' INT TERM
 export http_proxy=http://127.0.0.1:$STUB_PORT no_proxy=127.0.0.1,localhost
-export PATH="$here/bin:$PATH" MONO_IOMAP=all LD_LIBRARY_PATH="$here/native${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
+export MONO_IOMAP=all LD_LIBRARY_PATH="$here/native${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$STUB_PORT) 2>/dev/null && break; sleep 0.1; done
 "$@" &
 program=$!

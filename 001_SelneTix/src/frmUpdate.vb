@@ -44,12 +44,13 @@ Partial Friend Class frmUpdate
     End Sub
 
     ''' <summary>
-    ''' Steps the dots one frame and repaints; once Cancel has been called the window closes.
+    ''' Steps the dots one frame and repaints; once Cancel has been called the window closes. Close
+    ''' does nothing while another modal box is open, so each tick tries again until the window is
+    ''' gone and its timer with it.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If Me._Cancel Then
-            Timer1.Enabled = False
             Me.Close()
             Exit Sub
         End If

@@ -124,7 +124,12 @@ Public Class frmFind
             If chkSearchUp.Checked Then : searchtype = searchtype Or RichTextBoxFinds.Reverse : End If
 
             ' Search!
-            nResult = .txtData.Find(txtFind.Text, nStart, searchtype)
+            ' Searching up looks for the last match that ends before the selection.
+            If chkSearchUp.Checked Then
+                nResult = .txtData.Find(txtFind.Text, 0, .txtData.SelectionStart, searchtype)
+            Else
+                nResult = .txtData.Find(txtFind.Text, nStart, searchtype)
+            End If
             ' Did we find it?
             If nResult > 0 Then
                 ' Select, and set the focus to the find location

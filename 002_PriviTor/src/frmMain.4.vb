@@ -157,7 +157,8 @@ Partial Public Class frmMain
         sstMain.ProgressBarVisible = False
         ' The content type must be longer than "image" itself. For example, "image/png" takes the
         ' image path, while a bare "image" is shown as text.
-        If URL.ContentType.Length > "image".Length Then
+        ' A page that was not crawled (mailto, file, FTP) has no content type and no data to show.
+        If Len(URL.ContentType) > "image".Length Then
             If LCase(Strings.Left(URL.ContentType, "image".Length)) = "image" Then
                 bImage = GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Options", "DisplayGraphics", False, True)
 
@@ -173,7 +174,7 @@ Partial Public Class frmMain
             Else
                 txtData.Text = BinaryToText(URL.Data)
             End If
-        Else
+        ElseIf URL.Data IsNot Nothing Then
             txtData.Text = BinaryToText(URL.Data)
         End If
 
@@ -276,7 +277,8 @@ Partial Public Class frmMain
 
         ' Paste is enabled if any clipboard format can be pasted, but a read-only box always
         ' disables it afterwards.
-        formats = Clipboard.GetDataObject.GetFormats(True)
+        ' An empty clipboard gives no data object, and nothing to paste.
+        formats = If(Clipboard.GetDataObject?.GetFormats(True), New String() {})
         For i As Integer = 0 To formats.Length - 1
             If txtRich.CanPaste(DataFormats.GetFormat(formats(i))) Then
                 cmnEditPaste.Enabled = True
@@ -324,7 +326,8 @@ Partial Public Class frmMain
         mnuEditFind.Enabled = txtRich.Text.Length > 0
         mnuEditPaste.Enabled = False
 
-        formats = Clipboard.GetDataObject.GetFormats(True)
+        ' An empty clipboard gives no data object, and nothing to paste.
+        formats = If(Clipboard.GetDataObject?.GetFormats(True), New String() {})
         For i As Integer = 0 To formats.Length - 1
             If txtRich.CanPaste(DataFormats.GetFormat(formats(i))) Then
                 mnuEditPaste.Enabled = True
@@ -361,9 +364,9 @@ Partial Public Class frmMain
         Dim NewNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
 
 
-        ' DragOver has already set the selection to the node under the pointer. Over empty space
-        ' GetNodeAt returns Nothing, so the node is added at root level.
-        Dim DestNode As TreeNode = tvwList.SelectedNode
+        ' The node under the pointer; over empty space GetNodeAt returns Nothing, so the node is
+        ' added at root level.
+        Dim DestNode As TreeNode = tvwList.GetNodeAt(tvwList.PointToClient(New Point(e.X, e.Y)))
 
         ' Remove the drop node from its current location
         NewNode.Remove()
@@ -410,7 +413,9 @@ Partial Public Class frmMain
         If tvwList.SelectedNode Is DestNode Then Return
 
 
-        tvwList.SelectedNode = DestNode
+        ' Over empty space the selection stays: Mono's TreeView fails on its next mouse move
+        ' after a drag has set it to Nothing.
+        If DestNode IsNot Nothing Then tvwList.SelectedNode = DestNode
 
         Dim NewNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
 
@@ -545,7 +550,7 @@ Partial Public Class frmMain
                     p.Address = New Uri(s)
                     p.BypassProxyOnLocal = CBool(GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "ProxyLocal", Str(True), True))
                     ' The bypass list is stored as one string separated by ';'.
-                    p.BypassList = Str(GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "ProxtExcList", "", True)).Split(";"c)
+                    p.BypassList = CStr(GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "ProxtExcList", "", True)).Split(";"c)
                 End If
                 URL.Proxy = p
             End If

@@ -204,10 +204,12 @@ Partial Public Class frmMain
             xDE = xD.CreateXmlDeclaration("1.0", "UTF-8", "yes")
             xD.AppendChild(xDE)
 
-            ' Every root entry of the tree is appended directly to the document, with its subtree
-            ' nested inside.
+            ' A single root entry is the document element, with its subtree nested inside. XML takes
+            ' one root element only, so several root entries are held in a Nodes element.
+            Dim xRoot As XmlNode = xD
+            If tvwList.Nodes.Count > 1 Then xRoot = xD.AppendChild(xD.CreateElement("Nodes"))
             For Each tNode As TreeNode In tvwList.Nodes
-                xD.AppendChild(CreateElement(xD, tNode))
+                xRoot.AppendChild(CreateElement(xD, tNode))
             Next
 
             Dim xWS As New XmlWriterSettings
@@ -251,8 +253,9 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Builds one Node element per tree entry. Name holds the tree text, URL holds the address, the
-    ''' inner text holds the downloaded data as hex, and each child is a nested Node element.
+    ''' Builds one Node element per tree entry. Name holds the tree text, URL holds the address,
+    ''' ContentType the page's type, the inner text holds the downloaded data as hex, and each child
+    ''' is a nested Node element.
     ''' </summary>
     Public Function CreateElement(ByVal xD As XmlDocument, ByVal tNode As TreeNode) As XmlElement
         sstMain.Text = "Writting to file: '" & tNode.Text & "'..."
@@ -276,6 +279,9 @@ Partial Public Class frmMain
         xA.Value = uui.URL & ""
         xE.Attributes.Append(xA)
 
+        xA = xD.CreateAttribute("ContentType")
+        xA.Value = uui.ContentType & ""
+        xE.Attributes.Append(xA)
 
         For Each tn As TreeNode In tNode.Nodes
             xE.AppendChild(CreateElement(xD, tn))
@@ -334,6 +340,8 @@ Partial Public Class frmMain
 
         Dim uiItem As New URLItem
         uiItem.URL = xE.Attributes("URL").Value
+        ' Files saved before ContentType was kept have none, and read as empty.
+        uiItem.ContentType = xE.Attributes("ContentType")?.Value & ""
         ' Only the node's own text holds its hex data; InnerText would add that of its children.
         Dim sData As String = xE.SelectSingleNode("text()")?.Value & ""
         ' Reverses the hex encoding done in CreateElement; a node saved without data stays
@@ -617,6 +625,8 @@ Partial Public Class frmMain
 
     Private Sub mnuFilePrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilePrint.Click
         Dim PrintDialog As PrintDialog = New PrintDialog()
+        ' The page settings chosen in Page Setup are applied before printing.
+        PrintDocument.DefaultPageSettings = PrintPageSettings
         PrintDialog.Document = PrintDocument
         If PrintDialog.ShowDialog(Me) = DialogResult.OK Then
             PrintDocument.Print()

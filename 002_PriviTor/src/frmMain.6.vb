@@ -25,7 +25,10 @@ Partial Public Class frmMain
             Dim xmdXML As New XmlDocument
             Dim tndNode As TreeNode
             xmdXML.Load(Me.sFile)
-            For Each xndNode As XmlNode In xmdXML.ChildNodes
+            ' Several root entries are saved inside a Nodes element.
+            Dim xRoot As XmlNode = xmdXML
+            If xmdXML.DocumentElement.Name = "Nodes" Then xRoot = xmdXML.DocumentElement
+            For Each xndNode As XmlNode In xRoot.ChildNodes
                 ' CreateNode may return Nothing; those XML nodes are left out of the tree.
                 tndNode = CreateNode(xmdXML, xndNode)
                 If tndNode IsNot Nothing Then _

@@ -138,7 +138,6 @@ Partial Class frmOptions
         'btnProxy
         '
         Me.btnProxy.BackColor = System.Drawing.Color.Silver
-        Me.btnProxy.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnProxy.Location = New System.Drawing.Point(227, 140)
         Me.btnProxy.Name = "btnProxy"
         Me.btnProxy.Size = New System.Drawing.Size(147, 23)
@@ -150,7 +149,6 @@ Partial Class frmOptions
         'btnDefault
         '
         Me.btnDefault.BackColor = System.Drawing.Color.Silver
-        Me.btnDefault.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnDefault.Location = New System.Drawing.Point(13, 169)
         Me.btnDefault.Name = "btnDefault"
         Me.btnDefault.Size = New System.Drawing.Size(75, 23)
@@ -175,7 +173,6 @@ Partial Class frmOptions
         'cmdBrowse
         '
         Me.cmdBrowse.BackColor = System.Drawing.Color.Silver
-        Me.cmdBrowse.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdBrowse.Location = New System.Drawing.Point(299, 53)
         Me.cmdBrowse.Name = "cmdBrowse"
         Me.cmdBrowse.Size = New System.Drawing.Size(75, 23)

@@ -50,6 +50,10 @@ Public Class frmSplash
         Dm = Me.ClientSize.Height - Me.Height
         Me.Height = pctBramezo.Top + pctBramezo.Height + 8 - Dm
         Application.DoEvents()
+    End Sub
+
+    Private Sub frmSplash_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' The form is put on screen only after Load returns, so the fades run from here.
         StartUp()
         Application.DoEvents()
     End Sub
@@ -117,6 +121,9 @@ Public Class frmSplash
         If Cmd = "-O" Then
             ' With -O only the options dialog opens, owned by frmMain.
             frmOptions.ShowDialog(frmMain)
+            ' Disposed while its owner can still lay itself out, then the program ends as with -M.
+            frmOptions.Dispose()
+            End
         Else
             frmMain.Show()
             If StartFile.Length > 0 Then

@@ -74,8 +74,8 @@ Public Module mdlMain
     End Enum
     Public Function CheckStartCommand() As String
         Dim mResult As String = ""
-        Dim sCommand As String = UCase(Microsoft.VisualBasic.Command)
-        Dim sCS As String = Left(sCommand, 2)
+        Dim sCommand As String = Microsoft.VisualBasic.Command
+        Dim sCS As String = UCase(Left(sCommand, 2))
 
         If sCommand.Length >= sCS.Length Then
             If Left(sCS, 1) = "-" Then

@@ -109,6 +109,9 @@ Public Class ProjectTests
             main.Show()
             main.OpenFile(file)
             Assert.True(main.CrawlPage(main.tvwList.Nodes(0)))
+            Assert.True(main.CrawlPage(main.tvwList.Nodes(0).Nodes(6)))
+            ' A second top-level entry, as Project > Add makes with nothing selected.
+            main.tvwList.Nodes.Add(Node("second", Root & "dir/index.htm"))
             main.mnuFileSave.PerformClick()
             saved = Names(main.tvwList.Nodes)
         End Using
@@ -116,10 +119,15 @@ Public Class ProjectTests
             main.Show()
             main.OpenFile(file)
             Assert.Equal(saved, Names(main.tvwList.Nodes))
+            Assert.Equal(2, main.tvwList.Nodes.Count)
             Dim page As TreeNode = main.tvwList.Nodes(0)
             Assert.Equal(Pages("/dir/index.htm").Item2, CType(page.Tag, mdlMain.URLItem).Data)
+            Assert.Equal("text/html", CType(page.Tag, mdlMain.URLItem).ContentType)
             Assert.Equal(Root & "dir/rel.htm", Url(page.Nodes(1)))
             Assert.Null(CType(page.Nodes(1).Tag, mdlMain.URLItem).Data)
+            ' The picture shows as a picture again, as it did before saving.
+            main.tvwList.SelectedNode = page.Nodes(6)
+            Assert.Equal("image/png" & vbCrLf & "To view images, change your options in the options menu.", main.txtData.Text)
         End Using
     End Sub
 
@@ -215,6 +223,8 @@ Public Class ProjectTests
             find.Controls.Find("txtFind", True)(0).Text = "Two"
             CType(find.Controls.Find("chkMatchCase", True)(0), CheckBox).Checked = True
             CType(find.Controls.Find("chkMatchWholeWword", True)(0), CheckBox).Checked = True
+            Dim searchUp As CheckBox = CType(find.Controls.Find("chkSearchUp", True)(0), CheckBox)
+            searchUp.Checked = False
             Dim findNext As Button = CType(find.Controls.Find("btnFind", True)(0), Button)
             findNext.PerformClick()
             Assert.Equal({4, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
@@ -222,21 +232,40 @@ Public Class ProjectTests
                 findNext.PerformClick()
                 Assert.Equal({"There are no more results that meet this criteria."}, answer.Seen)
             End Using
+
+            ' Search Up from the end finds the match before the selection, then the one before it.
+            main.txtData.Select(main.txtData.Text.Length, 0)
+            CType(find.Controls.Find("chkMatchWholeWword", True)(0), CheckBox).Checked = False
+            searchUp.Checked = True
+            Using answer As New AutoAnswer(DialogResult.OK)
+                findNext.PerformClick()
+                Assert.Equal({13, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
+                findNext.PerformClick()
+                Assert.Equal({4, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
+                Assert.Empty(answer.Seen)
+            End Using
             find.Close()
         End Using
     End Sub
 
     <Fact>
     Public Sub CutAndPasteMoveTheSelectedPageText()
+        Dim openEdit As Action(Of frmMain) = Sub(main) GetType(MenuItem).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.mnuEdit, {EventArgs.Empty})
         Using main As New frmMain()
             main.Show()
             Dim page As TreeNode = Node("page", "http://a.example/", Encoding.ASCII.GetBytes("alpha beta"))
             main.tvwList.Nodes.Add(page)
             main.tvwList.SelectedNode = page
+            ' The Edit menu opens with an empty clipboard, as at every start, with nothing to paste.
+            Clipboard.Clear()
+            openEdit(main)
+            Assert.False(main.mnuEditPaste.Enabled)
             main.mnuEditSelectAll.PerformClick()
             Assert.Equal(10, main.txtData.SelectionLength)
             main.mnuEditCut.PerformClick()
             Assert.Equal("", main.txtData.Text)
+            openEdit(main)
+            Assert.True(main.mnuEditPaste.Enabled)
             main.mnuEditPaste.PerformClick()
             main.mnuEditPaste.PerformClick()
             Assert.StartsWith("alpha betaalpha beta", main.txtData.Text)

@@ -28,8 +28,12 @@ Public Class StartTests
         End Using
     End Function
 
+    Private Shared Sub XDoTool(ByVal arguments As String)
+        Process.Start(New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False}).WaitForExit()
+    End Sub
+
     Private Shared Function SavedProject() As String
-        Dim file As String = Path.Combine(Path.GetTempPath(), "start" & Guid.NewGuid().ToString("N") & ".xcl")
+        Dim file As String = Path.Combine(Path.GetTempPath(), "Start" & Guid.NewGuid().ToString("N") & ".xcl")
         IO.File.WriteAllText(file, "<Node Name=""Example"" URL=""http://www.example.com/"">3C68746D6C3E<Node Name=""About"" URL=""http://www.example.com/about.htm"" /></Node>")
         Return file
     End Function
@@ -43,21 +47,35 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub AFileArgumentStartsTheMainWindow()
-        Using priviTor As Process = Start(SavedProject())
-            Dim shown As Boolean = False
+    Public Sub AFileArgumentOpensItsNodesInTheMainWindow()
+        Dim file As String = SavedProject()
+        Using priviTor As Process = Start(file)
+            Dim shown As Text.RegularExpressions.Match = Nothing
             For i As Integer = 1 To 60
                 Threading.Thread.Sleep(500)
                 If priviTor.HasExited Then Exit For
-                If WindowNames().Contains("""PriviTor"":") Then
-                    shown = True
-                    Exit For
-                End If
+                shown = Text.RegularExpressions.Regex.Match(WindowNames(), """PriviTor"": \(\)\s+\S+\s+\+(\d+)\+(\d+)")
+                If shown.Success Then Exit For
+            Next
+            Assert.True(shown.Success)
+            ' File > Save writes the tree back to the file it was opened from.
+            Threading.Thread.Sleep(1000)
+            Dim x As Integer = CInt(shown.Groups(1).Value), y As Integer = CInt(shown.Groups(2).Value)
+            XDoTool("mousemove " & x + 13 & " " & y + 10 & " click 1")
+            Threading.Thread.Sleep(700)
+            XDoTool("mousemove " & x + 48 & " " & y + 81 & " click 1")
+            Dim saved As String = ""
+            For i As Integer = 1 To 20
+                Threading.Thread.Sleep(500)
+                saved = IO.File.ReadAllText(file)
+                If saved.Contains("<?xml") Then Exit For
             Next
             Dim running As Boolean = Not priviTor.HasExited
             If running Then priviTor.Kill()
             Assert.True(running)
-            Assert.True(shown)
+            Assert.Contains("<?xml", saved)
+            Assert.Contains("Name=""Example""", saved)
+            Assert.Contains("Name=""About""", saved)
         End Using
     End Sub
 

@@ -309,8 +309,9 @@ Public Class MenuProvider
         End If
 
         If Not IsTopLevel(item) Then
-            Dim index As Integer = -1
-            m_ImageIndex.TryGetValue(item, index)
+            Dim index As Integer
+            ' An item given no image draws none, and a checked one its check mark.
+            If Not m_ImageIndex.TryGetValue(item, index) Then index = -1
             Dim column As Integer = IconColumnWidth()
             If m_ImageList IsNot Nothing AndAlso index >= 0 AndAlso index < m_ImageList.Images.Count Then
                 Dim image As Image = m_ImageList.Images(index)

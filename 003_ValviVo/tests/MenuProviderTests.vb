@@ -42,7 +42,8 @@ Public Class MenuProviderTests
             images.Images.Add(Swatch(Color.Blue))
             Dim open As New MenuItem("&Open")
             Dim save As New MenuItem("&Save")
-            host.Menu = New MainMenu({New MenuItem("&File", {open, save})})
+            Dim wrap As New MenuItem("&Wrap") With {.Checked = True}
+            host.Menu = New MainMenu({New MenuItem("&File", {open, save, wrap})})
             Dim provider As New MenuProvider() With {.ImageList = images, .MenuColor = Color.White, .MenuIconColor = Color.White}
             provider.SetImageIndex(open, 1)
             provider.SetImageIndex(save, -1)
@@ -53,6 +54,11 @@ Public Class MenuProviderTests
                 Assert.Equal(Color.Blue.ToArgb(), canvas.GetPixel(11, 11).ToArgb())
                 Draw(save, g, New Rectangle(0, 0, 120, 22))
                 Assert.Equal(Color.White.ToArgb(), canvas.GetPixel(11, 11).ToArgb())
+                ' An item given no image draws no image 0, but its check mark.
+                Draw(wrap, g, New Rectangle(0, 0, 120, 22))
+                Dim glyph As Color() = (From x In Enumerable.Range(3, 16) From y In Enumerable.Range(3, 16) Select canvas.GetPixel(x, y)).ToArray()
+                Assert.DoesNotContain(Color.Red.ToArgb(), glyph.Select(Function(c) c.ToArgb()))
+                Assert.Contains(glyph, Function(c) c.GetBrightness() < 0.5F)
             End Using
         End Using
     End Sub

@@ -18,7 +18,7 @@ Partial Class frmError
     Friend WithEvents lblErrorMessage As System.Windows.Forms.Label
     Friend WithEvents lblErrorSorry As System.Windows.Forms.Label
     Friend WithEvents lblErrorDirections As System.Windows.Forms.Label
-    Friend WithEvents txtErrorLog As System.Windows.Forms.TextBox
+    Public WithEvents txtErrorLog As System.Windows.Forms.TextBox
     Friend WithEvents _optError_0 As System.Windows.Forms.RadioButton
     Friend WithEvents _optError_1 As System.Windows.Forms.RadioButton
     Friend WithEvents _optError_2 As System.Windows.Forms.RadioButton

@@ -40,11 +40,14 @@ Public Module mdlMain
         GetSystemData = ""
 
         If Not (fForm Is Nothing) Then
-            ' fForm is late bound and must expose DefInstance.optError with at least three items.
+            ' fForm is late bound and must expose DefInstance.optError with at least three items,
+            ' and DefInstance.txtErrorLog.
             ' The result looks like "UserCritical: False,True,False".
             GetSystemData = "UserCritical: " & fForm.DefInstance.optError(0).Checked & "," & _
                             fForm.DefInstance.optError(1).Checked & "," & _
                             fForm.DefInstance.optError(2).Checked & vbCrLf & vbCrLf
+            ' What the user typed about what they were doing.
+            GetSystemData = GetSystemData & "UserDescription: " & fForm.DefInstance.txtErrorLog.Text & vbCrLf & vbCrLf
         End If
 
         If Not (sMessage Is Nothing) Then

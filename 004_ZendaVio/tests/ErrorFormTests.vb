@@ -20,10 +20,12 @@ Public Class ErrorFormTests
     <Fact>
     Public Sub SystemDataHoldsTheChoiceTheExceptionAndItsNumberedInnerExceptions()
         frmError.DefInstance.optError(2).Checked = True
+        frmError.DefInstance.txtErrorLog.Text = "Saving"
         Dim ex As Exception = Thrown("outer", Thrown("middle", Thrown("inner")))
         Dim data As String = GetSystemData(ex, frmError.DefInstance)
 
-        Assert.StartsWith("UserCritical: False,False,True" & vbCrLf & vbCrLf & "Message: System.InvalidOperationException: outer", data)
+        Assert.StartsWith("UserCritical: False,False,True" & vbCrLf & vbCrLf & "UserDescription: Saving" & vbCrLf & vbCrLf &
+                          "Message: System.InvalidOperationException: outer", data)
         Assert.Contains("TargetSite.MemberType: Method", data)
         Dim first As Integer = data.IndexOf("---------- (1)")
         Dim second As Integer = data.IndexOf("---------- (2)")
@@ -93,6 +95,7 @@ Public Class ErrorFormTests
     <Fact>
     Public Sub SubmitSendsTheReportAndClosesOnGood()
         NotifyErrorMessage(Thrown("Submitted error"))
+        frmError.DefInstance.txtErrorLog.Text = "I was opening a project"
         Using answer As New AutoAnswer(DialogResult.OK)
             frmError.DefInstance.cmdSubmit.PerformClick()
             Assert.Equal({"The error transaction has completed successfully!"}, answer.Seen)
@@ -101,6 +104,7 @@ Public Class ErrorFormTests
         Dim log As String = File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("STUB_LOGS"), "errors.log"))
         Assert.Contains("Message: Submitted error" & vbLf, log)
         Assert.Contains("UserCritical: False,True,False", log)
+        Assert.Contains("UserDescription: I was opening a project", log)
     End Sub
 
     <Fact>

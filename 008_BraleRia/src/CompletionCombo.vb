@@ -78,6 +78,7 @@ Public Class CompletionCombo
 
     ''' <summary>
     ''' The id of the selected item, or Nothing; setting an id that no item has clears the selection.
+    ''' An enum value selects the item whose id has its number.
     ''' </summary>
     Public Property SelectedItemID() As Object
         Get
@@ -87,7 +88,9 @@ Public Class CompletionCombo
         End Get
         Set(ByVal Value As Object)
             For i As Integer = 0 To BaseItems.Count - 1
-                If Object.Equals(CType(BaseItems(i), Item).ID, Value) Then
+                Dim oID As Object = CType(BaseItems(i), Item).ID
+                If Object.Equals(oID, Value) OrElse (TypeOf Value Is [Enum] AndAlso
+                        Object.Equals(oID, Convert.ChangeType(Value, [Enum].GetUnderlyingType(Value.GetType())))) Then
                     Me.SelectedIndex = i
                     Return
                 End If

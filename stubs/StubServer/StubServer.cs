@@ -222,8 +222,10 @@ static class StubServer
     // as defagt asks.
     static Reply HelpPage(NameValueCollection query)
     {
-        XmlElement project = Project(query["project"] ?? "");
-        if (project == null) return new Reply(404, "No such help project: " + query["project"]);
+        // The URL may carry project= twice, and "project>window": the first value's project counts.
+        string name = (query.GetValues("project") ?? new[] { "" })[0].Split('>')[0];
+        XmlElement project = Project(name);
+        if (project == null) return new Reply(404, "No such help project: " + name);
         List<XmlElement> topics = Topics(project);
         XmlElement topic = topics.FirstOrDefault(t => t.GetAttribute("Id") == query["topic"]) ?? topics.First();
         var page = new StringBuilder("<html><head><title>" + SecurityElement.Escape(topic.GetAttribute("Title")) + "</title></head><body><h1>" +
