@@ -57,22 +57,24 @@ Public Class StartTests
                 shown = Text.RegularExpressions.Regex.Match(WindowNames(), """PriviTor"": \(\)\s+\S+\s+\+(\d+)\+(\d+)")
                 If shown.Success Then Exit For
             Next
-            Assert.True(shown.Success)
-            ' File > Save writes the tree back to the file it was opened from.
-            Threading.Thread.Sleep(1000)
-            Dim x As Integer = CInt(shown.Groups(1).Value), y As Integer = CInt(shown.Groups(2).Value)
-            XDoTool("mousemove " & x + 13 & " " & y + 10 & " click 1")
-            Threading.Thread.Sleep(700)
-            XDoTool("mousemove " & x + 48 & " " & y + 81 & " click 1")
             Dim saved As String = ""
-            For i As Integer = 1 To 20
-                Threading.Thread.Sleep(500)
-                saved = IO.File.ReadAllText(file)
-                If saved.Contains("<?xml") Then Exit For
-            Next
+            If shown.Success Then
+                ' File > Save writes the tree back to the file it was opened from.
+                Threading.Thread.Sleep(1000)
+                Dim x As Integer = CInt(shown.Groups(1).Value), y As Integer = CInt(shown.Groups(2).Value)
+                XDoTool("mousemove " & x + 13 & " " & y + 10 & " click 1")
+                Threading.Thread.Sleep(700)
+                XDoTool("mousemove " & x + 48 & " " & y + 81 & " click 1")
+                For i As Integer = 1 To 20
+                    Threading.Thread.Sleep(500)
+                    saved = IO.File.ReadAllText(file)
+                    If saved.Contains("<?xml") Then Exit For
+                Next
+            End If
             Dim running As Boolean = Not priviTor.HasExited
             If running Then priviTor.Kill()
             Assert.True(running)
+            Assert.True(shown.Success)
             Assert.Contains("<?xml", saved)
             Assert.Contains("Name=""Example""", saved)
             Assert.Contains("Name=""About""", saved)
