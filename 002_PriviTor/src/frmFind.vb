@@ -131,7 +131,7 @@ Public Class frmFind
                 nResult = .txtData.Find(txtFind.Text, nStart, searchtype)
             End If
             ' Did we find it?
-            If nResult > 0 Then
+            If nResult >= 0 Then
                 ' Select, and set the focus to the find location
                 .txtData.Select(nResult, Me.txtFind.Text.Length)
                 .txtData.Focus()

@@ -215,7 +215,7 @@ Public Class ProjectTests
     Public Sub FindSelectsEachMatchThenSaysThereAreNoMore()
         Using main As New frmMain()
             main.Show()
-            Dim page As TreeNode = Node("page", "http://a.example/", Encoding.ASCII.GetBytes("one Two two, Twofold"))
+            Dim page As TreeNode = Node("page", "http://a.example/", Encoding.ASCII.GetBytes("Two Two two, Twofold"))
             main.tvwList.Nodes.Add(page)
             main.tvwList.SelectedNode = page
             main.mnuEditFind.PerformClick()
@@ -233,7 +233,7 @@ Public Class ProjectTests
                 Assert.Equal({"There are no more results that meet this criteria."}, answer.Seen)
             End Using
 
-            ' Search Up from the end finds the match before the selection, then the one before it.
+            ' Search Up from the end finds the match before the selection, then each one before it, down to the first character.
             main.txtData.Select(main.txtData.Text.Length, 0)
             CType(find.Controls.Find("chkMatchWholeWword", True)(0), CheckBox).Checked = False
             searchUp.Checked = True
@@ -242,6 +242,8 @@ Public Class ProjectTests
                 Assert.Equal({13, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
                 findNext.PerformClick()
                 Assert.Equal({4, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
+                findNext.PerformClick()
+                Assert.Equal({0, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
                 Assert.Empty(answer.Seen)
             End Using
             find.Close()
