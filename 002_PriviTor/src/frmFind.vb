@@ -108,9 +108,9 @@ Public Class frmFind
         With CType(Me.Owner, frmMain)
             ' What text to start at?
             Dim nStart As Integer, nResult As Integer = 0
-            ' Starts one character past the current selection start, so a forward Find Next moves
+            ' Starts at the caret, or one character past a selection, so a forward Find Next moves
             ' past the match already selected.
-            nStart = .txtData.SelectionStart + 1
+            nStart = .txtData.SelectionStart + If(.txtData.SelectionLength > 0, 1, 0)
             ' Guard to keep from searching past the end of the string
             If .txtData.Text.Length <= nStart Then
                 nStart = .txtData.Text.Length

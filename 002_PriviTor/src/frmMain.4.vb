@@ -368,6 +368,14 @@ Partial Public Class frmMain
         ' added at root level.
         Dim DestNode As TreeNode = tvwList.GetNodeAt(tvwList.PointToClient(New Point(e.X, e.Y)))
 
+        ' A node dropped onto itself or inside its own subtree stays where it is. DragOver refuses
+        ' such a drop, but Mono raises DragDrop without it when the pointer stops as the drag begins.
+        Dim ParentNode As TreeNode = DestNode
+        Do Until ParentNode Is Nothing
+            If ParentNode Is NewNode Then IsMoving = False : Return
+            ParentNode = ParentNode.Parent
+        Loop
+
         ' Remove the drop node from its current location
         NewNode.Remove()
 
@@ -408,14 +416,10 @@ Partial Public Class frmMain
         Dim DestNode As TreeNode = tvwList.GetNodeAt(pt)
 
 
-        ' Hovering over the same node keeps the Effect decided on the earlier DragOver and avoids
-        ' setting the selection again.
-        If tvwList.SelectedNode Is DestNode Then Return
-
-
-        ' Over empty space the selection stays: Mono's TreeView fails on its next mouse move
-        ' after a drag has set it to Nothing.
-        If DestNode IsNot Nothing Then tvwList.SelectedNode = DestNode
+        ' Hovering over the selected node does not set the selection again. Over empty space the
+        ' selection stays: Mono's TreeView fails on its next mouse move after a drag has set it
+        ' to Nothing.
+        If DestNode IsNot Nothing AndAlso tvwList.SelectedNode IsNot DestNode Then tvwList.SelectedNode = DestNode
 
         Dim NewNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
 

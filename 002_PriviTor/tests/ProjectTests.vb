@@ -227,6 +227,8 @@ Public Class ProjectTests
             searchUp.Checked = False
             Dim findNext As Button = CType(find.Controls.Find("btnFind", True)(0), Button)
             findNext.PerformClick()
+            Assert.Equal({0, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
+            findNext.PerformClick()
             Assert.Equal({4, 3}, {main.txtData.SelectionStart, main.txtData.SelectionLength})
             Using answer As New AutoAnswer(DialogResult.OK)
                 findNext.PerformClick()
@@ -350,10 +352,14 @@ Public Class ProjectTests
             Assert.Equal("A(B)", Names(main.tvwList.Nodes))
             Assert.Same(b, main.tvwList.SelectedNode)
 
-            main.tvwList.SelectedNode = Nothing
+            ' The selected node over its own row is refused; dropped there (Mono drops after DragEnter
+            ' alone when the pointer stops as the drag begins), the tree stays as it was.
             Dim onItself As DragEventArgs = over(b)
+            raise(main.tvwList, "OnDragEnter", onItself)
             raise(main.tvwList, "OnDragOver", onItself)
             Assert.Equal(DragDropEffects.None, onItself.Effect)
+            raise(main.tvwList, "OnDragDrop", over(b))
+            Assert.Equal("A(B)", Names(main.tvwList.Nodes))
         End Using
     End Sub
 
