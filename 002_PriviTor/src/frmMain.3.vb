@@ -256,6 +256,10 @@ Partial Public Class frmMain
     ''' End stops the process at once, after the Closing handler has saved settings.
     ''' </summary>
     Private Sub frmMain_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+        ' Mono closes its message boxes without disposing them, so they stay owned by frmSplash, the
+        ' hidden main form. Disposing it before End keeps their finalizers from laying out the splash
+        ' after its pictures are freed.
+        frmSplash.Dispose()
         End
     End Sub
 
