@@ -370,11 +370,7 @@ Partial Public Class frmMain
 
         ' A node dropped onto itself or inside its own subtree stays where it is. DragOver refuses
         ' such a drop, but Mono raises DragDrop without it when the pointer stops as the drag begins.
-        Dim ParentNode As TreeNode = DestNode
-        Do Until ParentNode Is Nothing
-            If ParentNode Is NewNode Then IsMoving = False : Return
-            ParentNode = ParentNode.Parent
-        Loop
+        If IsWithinNode(DestNode, NewNode) Then IsMoving = False : Return
 
         ' Remove the drop node from its current location
         NewNode.Remove()
@@ -424,19 +420,26 @@ Partial Public Class frmMain
         Dim NewNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
 
         ' Prevent target node from being within the source tree
-
-        Do Until DestNode Is Nothing
-            If DestNode Is NewNode Then
-                e.Effect = DragDropEffects.None
-                Exit Sub
-            End If
-            DestNode = DestNode.Parent
-        Loop
+        If IsWithinNode(DestNode, NewNode) Then
+            e.Effect = DragDropEffects.None
+            Exit Sub
+        End If
 
         ' Allow drop (don't allow it to be dropped on itself)
         e.Effect = DragDropEffects.Move
 
     End Sub
+
+    ''' <summary>
+    ''' True when DestNode is NewNode itself or lies inside its subtree, where NewNode cannot go.
+    ''' </summary>
+    Private Function IsWithinNode(ByVal DestNode As TreeNode, ByVal NewNode As TreeNode) As Boolean
+        Do Until DestNode Is Nothing
+            If DestNode Is NewNode Then Return True
+            DestNode = DestNode.Parent
+        Loop
+        Return False
+    End Function
 
     Private Sub tvwList_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tvwList.Enter
         EnableToolStripButtons()
