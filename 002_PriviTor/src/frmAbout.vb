@@ -48,6 +48,8 @@ Public Class frmAbout
         ' The same border offset as for the width, here including the title bar.
         intTitleBarHeight = Me.ClientSize.Height - Me.Height
         Me.Height = (Me.pnlAbout.Top + Me.pnlAbout.Height) + 8 - intTitleBarHeight
+        Graph.Dispose()
+        obj.Dispose()
     End Sub
     Private Sub cmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         Me.Close()

@@ -10,7 +10,7 @@ Public Class frmFind
 
     Private Sub frmFind_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Determine the width of the Find What label
-        Dim g As System.Drawing.Graphics = New PictureBox().CreateGraphics
+        Dim pic As New PictureBox, g As System.Drawing.Graphics = pic.CreateGraphics
         lblFind.SetBounds(8, 8, CInt(g.MeasureString(lblFind.Text, lblFind.Font).Width + 4), txtFind.Height)
         txtFind.SetBounds(lblFind.Left + lblFind.Width + 4, lblFind.Top, txtFind.Width, txtFind.Height)
         ' Adjust for window borders
@@ -48,6 +48,8 @@ Public Class frmFind
         ' Set the tooltip
         ToolTip.Active = RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ToolTip", CStr(True), True)
         cmdHelp.Visible = RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ShowHelp", CStr(True), True)
+        g.Dispose()
+        pic.Dispose()
     End Sub
 
     Private Sub frmFind_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing

@@ -55,7 +55,7 @@ Partial Public Class frmMain
         mnuViewStatusbar_Click("frmMain_Load", New System.EventArgs)
         mnuViewToolbar.Checked = Not RegKey.GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ViewToolbar", True, True)
         mnuViewToolbar_Click("frmMain_Load", New System.EventArgs)
-        mnuViewWordWrap.Checked = Not RegKey.GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ViewWordWrap", True, True)
+        mnuViewWordWrap.Checked = Not RegKey.GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ViewWordWrap", False, True)
         mnuViewWordWrap_Click("frmMain_Load", New System.EventArgs)
         frmMainLoaded = True
         sstMain.Panels(0).Text = CInt(RegKey.GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Data", "OpenCntr", 0, True))
@@ -119,12 +119,12 @@ Partial Public Class frmMain
             bFirstCheck = 0
             iEndText = 0
             For i = 0 To UBound(LinkList)
-                While sHTML.IndexOf(LinkList(i)) > 0
+                While sHTML.IndexOf(LinkList(i)) >= 0
                     iStartLink = sHTML.IndexOf(LinkList(i))
                     iEndText = sHTML.IndexOf(LinkList(i)) + LinkList(i).Length
                     ' VB Left/Right count in characters, so Right(Left(s, n + 1), 1) is the
                     ' character at zero-based index n; this skips spaces after the marker.
-                    While Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Left(sHTML, iEndText + 1), 1) = " "
+                    While iEndText < sHTML.Length AndAlso Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Left(sHTML, iEndText + 1), 1) = " "
                         iEndText = iEndText + 1
                     End While
 
@@ -207,7 +207,7 @@ Partial Public Class frmMain
         Dim sURL As String = ""
         If sLink.StartsWith("/") Then
             sLink = sLink.TrimStart("/"c)
-            sURL = CombineLinks(sParentURL, sLink, "/"c)
+            sURL = New Uri(sParentURL).GetLeftPart(UriPartial.Authority) & "/" & sLink
         ElseIf sLink.StartsWith("../") Then
             sURL = CombineLinks(sParentURL, sLink, "/"c)
         ElseIf sLink.StartsWith("~/") Then
@@ -276,7 +276,9 @@ Partial Public Class frmMain
             Dim xml As New XmlDocument()
             ' Keeps the loader from fetching external resources the document refers to.
             xml.XmlResolver = Nothing
-            xml.Load(sDataDir)
+            Using xmlReader As XmlReader = XmlReader.Create(sDataDir, xmlSettings)
+                xml.Load(xmlReader)
+            End Using
             Dim xmlElement As XmlElement
             For Each xmlElement In CType(xml.DocumentElement.ChildNodes(), IEnumerable)
                 With xmlElement

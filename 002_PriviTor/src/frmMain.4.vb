@@ -132,6 +132,7 @@ Partial Public Class frmMain
             Catch ex As Exception
                 sstMain.Text = ""
                 Me.Cursor = Cursors.Default
+                sstMain.ProgressBarVisible = False
                 Application.DoEvents()
 
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "Error!")
@@ -164,10 +165,14 @@ Partial Public Class frmMain
 
                 If bImage = True Then
                     Dim stm As New MemoryStream(URL.Data)
-                    Dim bm As Bitmap = System.Drawing.Image.FromStream(stm)
+                    Try
+                        Dim bm As Bitmap = System.Drawing.Image.FromStream(stm)
 
-                    txtData.Text = ""
-                    txtData.InsertImage(bm)
+                        txtData.Text = ""
+                        txtData.InsertImage(bm)
+                    Catch ex As ArgumentException
+                        MsgBox(ex.Message, MsgBoxStyle.Critical, "Error!")
+                    End Try
                 Else
                     txtData.Text = URL.ContentType & vbCrLf & "To view images, change your options in the options menu."
                 End If
@@ -205,10 +210,14 @@ Partial Public Class frmMain
 
                         If bImage = True Then
                             Dim stm As New MemoryStream(URL.Data)
-                            Dim bm As Bitmap = System.Drawing.Image.FromStream(stm)
+                            Try
+                                Dim bm As Bitmap = System.Drawing.Image.FromStream(stm)
 
-                            txtData.Text = ""
-                            txtData.InsertImage(bm)
+                                txtData.Text = ""
+                                txtData.InsertImage(bm)
+                            Catch ex As ArgumentException
+                                MsgBox(ex.Message, MsgBoxStyle.Critical, "Error!")
+                            End Try
                         Else
                             txtData.Text = URL.ContentType & vbCrLf & "To view images, change your options in the options menu."
                         End If
@@ -575,7 +584,7 @@ Partial Public Class frmMain
                 URIInfo(New Uri(URL.URL), nNew.ImageIndex, URL.ProtocolType)
                 nNew.Tag = URL
 
-                If tvwList.SelectedNode Is Nothing Then
+                If tvwList.SelectedNode Is Nothing Or bRoot Then
                     tvwList.Nodes.Add(nNew)
                 Else
                     tvwList.SelectedNode.Nodes.Add(nNew)
@@ -598,7 +607,12 @@ Partial Public Class frmMain
             If URL.URL = "" Then Exit Sub
             If sName = "" Then Exit Sub
 
-            URIInfo(New Uri(URL.URL), tvwList.SelectedNode.ImageIndex, URL.ProtocolType)
+            Try
+                URIInfo(New Uri(URL.URL), tvwList.SelectedNode.ImageIndex, URL.ProtocolType)
+            Catch ex As UriFormatException
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
+                Exit Sub
+            End Try
             tvwList.SelectedNode.Tag = URL
             tvwList.SelectedNode.Text = sName
 

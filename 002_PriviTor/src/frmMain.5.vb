@@ -430,7 +430,7 @@ Partial Public Class frmMain
 
         cdFileDialog.Filter = sFilter & "|All types (*)|*"
         If bFound = False Then cdFileDialog.FilterIndex = UBound(sFileTypes) + 1
-        If bFound = False Then cdFileDialog.FilterIndex = UBound(sExt, 1) + 2
+        If bFound = False Then cdFileDialog.FilterIndex = UBound(sFileTypes) + 2
         cdFileDialog.CheckPathExists = True
         cdFileDialog.CheckFileExists = False
         cdFileDialog.OverwritePrompt = True

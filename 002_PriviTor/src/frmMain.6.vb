@@ -52,6 +52,7 @@ Partial Public Class frmMain
             Me._backBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
         End If
         Dim g As Graphics = Graphics.FromImage(Me._backBuffer)
+        MyBase.OnPaint(New PaintEventArgs(g, e.ClipRectangle))
         g.Dispose()
         'Now we simply draw the back buffer image and not the actual control!
         e.Graphics.DrawImageUnscaled(Me._backBuffer, 0, 0)

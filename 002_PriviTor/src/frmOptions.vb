@@ -113,7 +113,8 @@ Public Class frmOptions
         ' The Settings values are read here but never written by this form.
         ToolTip.Active = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ToolTip", CStr(True))
         Me.cmdHelp.Visible = BramezoRegKey.RegKey.GetRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\CydeRex\PriviTor\Settings", "ShowHelp", CStr(True))
-
+        G.Dispose()
+        tmpControl.Dispose()
     End Sub
 
 #End Region

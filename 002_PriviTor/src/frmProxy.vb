@@ -41,7 +41,8 @@ Public Class frmProxy
         Me.Height = btnCancel.Top + btnCancel.Height + 8 - iOffset
 
         cmdHelp.SetBounds(8, ClientSize.Height - (cmdHelp.Height + 8), cmdHelp.Width, cmdHelp.Height)
-
+        gr.Dispose()
+        pic.Dispose()
     End Sub
 
     Private Sub optUseProxy_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optUseProxy.CheckedChanged
@@ -107,7 +108,8 @@ Public Class frmProxy
 
         End If
 
-        MyBase.ShowDialog(owner)
+        ' A cancelled dialog leaves the caller's proxy type and proxy as they were.
+        If MyBase.ShowDialog(owner) <> DialogResult.OK Then Return DialogResult
 
         If optNoProxy.Checked Then iProxyType = ProxyType.NoProxy
         If optDefaultProxy.Checked Then iProxyType = ProxyType.Inherit
@@ -117,9 +119,9 @@ Public Class frmProxy
 
             Proxy = New WebProxy
 
-            ' Text that Uri cannot parse throws UriFormatException here, after the form has
-            ' closed.
-            If Not txtAddress.Text = "" Then Proxy.Address = New Uri(txtAddress.Text)
+            ' An address typed without a scheme, such as "127.0.0.1:8080", is taken as http. Other
+            ' text that Uri cannot parse throws UriFormatException here, after the form has closed.
+            If Not txtAddress.Text = "" Then Proxy.Address = New Uri(If(txtAddress.Text.Contains("://"), "", "http://") & txtAddress.Text)
 
             If Not txtExceptions.Text = "" Then Proxy.BypassList = txtExceptions.Text.Split(";"c)
 

@@ -46,7 +46,8 @@ Public Class frmSettings
         ' again.
         Call frmSettings_Resize(sender, e)
         Application.DoEvents()
-
+        g.Dispose()
+        nullControl.Dispose()
     End Sub
 
     Private Sub frmSettings_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
@@ -78,7 +79,8 @@ Public Class frmSettings
         frmFrameSettings.Width = pnlOptions.Width - 16
         cmdCancel.Left = pnlOptions.Width - (cmdCancel.Width + 8)
         cmdOk.Left = cmdCancel.Left - (cmdOk.Width + 4)
-
+        g.Dispose()
+        nullControl.Dispose()
     End Sub
 
     Private Sub frmSettings_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -134,6 +136,7 @@ Public Class frmSettings
         Me.Close()
     End Sub
     Private Sub cmdDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDefault.Click
+        chkShowHelp.Checked = True
         chkToolTip.Checked = True
         chkSplash.Checked = True
         chkAutoUpdate.Checked = True

@@ -50,6 +50,8 @@ Public Class frmSplash
         Dm = Me.ClientSize.Height - Me.Height
         Me.Height = pctBramezo.Top + pctBramezo.Height + 8 - Dm
         Application.DoEvents()
+        LblSize.Dispose()
+        EmptyPic.Dispose()
     End Sub
 
     Private Sub frmSplash_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown

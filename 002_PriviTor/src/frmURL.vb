@@ -73,6 +73,8 @@ Public Class frmURL
         ' With no stored value the panel starts expanded.
         IsExpanded = CBool(BramezoRegKey.RegKey.GetRegistry(RegistryHive.CurrentUser, "SOFTWARE\BramezoSystems\PriviTor\Settings", "URLExpand", Str(True), True))
         ExpandOptions()
+        g.Dispose()
+        pb.Dispose()
     End Sub
 
     Overloads Function ShowDialog(ByVal sTitle As String, ByVal ParentForm As Form, ByRef sURL As mdlMain.URLItem, ByRef sName As String) As DialogResult

@@ -187,7 +187,9 @@ Public Module mdlMain
 
             If System.IO.File.Exists(sTypes) = True Then
                 Dim xT As New System.Xml.XmlDocument
-                xT.Load(sTypes)
+                Using xR As System.Xml.XmlReader = System.Xml.XmlReader.Create(sTypes, xSettings)
+                    xT.Load(xR)
+                End Using
                 For Each xE As System.Xml.XmlElement In xT.DocumentElement.ChildNodes
                     If xE.Name = "FileVersion" Then
                         iVersion = CInt(xE.InnerText)
@@ -241,7 +243,9 @@ Public Module mdlMain
         If fClient.Exists = True Then
             Dim xT As New System.Xml.XmlDocument
             xT.XmlResolver = Nothing
-            xT.Load(fClient.FullName)
+            Using xR As System.Xml.XmlReader = System.Xml.XmlReader.Create(fClient.FullName, xSettings)
+                xT.Load(xR)
+            End Using
             For Each xE As System.Xml.XmlElement In xT.DocumentElement.ChildNodes
                 If xE.Name = "FileVersion" Then
                     iClientVer = CInt(xE.InnerText)
@@ -279,8 +283,12 @@ Public Module mdlMain
             Dim xDR As New System.Xml.XmlDocument
 
             xDL.XmlResolver = Nothing
-            xDL.Load(fClient.FullName)
-            xDR.Load(sTypes)
+            Using xR As System.Xml.XmlReader = System.Xml.XmlReader.Create(fClient.FullName, xSettings)
+                xDL.Load(xR)
+            End Using
+            Using xR As System.Xml.XmlReader = System.Xml.XmlReader.Create(sTypes, xSettings)
+                xDR.Load(xR)
+            End Using
             For Each xel As System.Xml.XmlElement In xDL.DocumentElement.ChildNodes
                 If xel.Name = "Ext" Then
                     Dim bFound As Boolean = True

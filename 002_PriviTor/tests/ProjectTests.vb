@@ -23,6 +23,8 @@ Public Class ProjectTests
             image.Save(png, Imaging.ImageFormat.Png)
             Pages("/dir/pic.png") = Tuple.Create("image/png", png.ToArray())
         End Using
+        Pages("/dir/bad.png") = Tuple.Create("image/png", Encoding.ASCII.GetBytes("not a picture"))
+        Pages("/dir/edge.htm") = Tuple.Create("text/html", Encoding.ASCII.GetBytes("href=first.htm <a href=   "))
         Site.Prefixes.Add(Root)
         Site.Start()
         Dim worker As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
@@ -84,7 +86,7 @@ Public Class ProjectTests
             Assert.Equal({Root & "abs.htm=" & Root & "abs.htm",
                           "rel.htm=" & Root & "dir/rel.htm",
                           "../up.htm=" & Root & "dir/../up.htm",
-                          "top.htm=" & Root & "dir/top.htm",
+                          "top.htm=" & Root & "top.htm",
                           "single.htm=" & Root & "dir/single.htm",
                           "unquoted.htm=" & Root & "dir/unquoted.htm",
                           "pic.png=" & Root & "dir/pic.png"}, links)
@@ -96,6 +98,23 @@ Public Class ProjectTests
             Using answer As New AutoAnswer(DialogResult.OK)
                 Assert.False(main.CrawlPage(page.Nodes(1)))
                 Assert.Equal({"The remote server returned an error: (404) Not Found."}, answer.Seen)
+                Assert.False(main.sstMain.ProgressBarVisible)
+            End Using
+
+            ' A marker at the first character is a link too, and one followed only by spaces ends the page.
+            Dim edge As TreeNode = Node("edge", Root & "dir/edge.htm", Nothing)
+            main.tvwList.Nodes.Add(edge)
+            Assert.True(main.CrawlPage(edge))
+            Assert.Equal({"first.htm"}, edge.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+
+            ' With images shown, a body that is no image is reported, not thrown.
+            Registry.CurrentUser.CreateSubKey("SOFTWARE\BramezoSystems\PriviTor\Options").SetValue("DisplayGraphics", "True")
+            Dim bad As TreeNode = Node("bad", Root & "dir/bad.png", Nothing)
+            main.tvwList.Nodes.Add(bad)
+            Using answer As New AutoAnswer(DialogResult.OK)
+                Assert.True(main.CrawlPage(bad))
+                main.tvwList.SelectedNode = bad
+                Assert.Equal(2, answer.Seen.Count)
             End Using
         End Using
     End Sub
@@ -159,21 +178,24 @@ Public Class ProjectTests
     Public Sub AddTakesTheUrlDialogsValuesAndRefusesAMalformedUrl()
         Using main As New frmMain()
             main.Show()
-            For Each entry As String() In {New String() {"Example", "http://www.example.com/"}, New String() {"Broken", "http//nowhere"}}
+            ' Project > Add adds at the top level, also while another entry is selected.
+            For Each entry As String() In {New String() {"Example", "http://www.example.com/"}, New String() {"Broken", "http//nowhere"}, New String() {"Second", "http://www.example.com/"}}
                 Using answer As New AutoAnswer(DialogResult.OK, Sub(dialog As Form)
                                                                     If dialog.Name <> "frmURL" Then Return
                                                                     dialog.Controls.Find("txtDisplayName", True)(0).Text = entry(0)
                                                                     dialog.Controls.Find("txtURL", True)(0).Text = entry(1)
                                                                     CType(dialog.Controls.Find("btnOk", True)(0), Button).PerformClick()
                                                                 End Sub)
-                    main.tvwList.SelectedNode = Nothing
+                    main.tvwList.SelectedNode = If(entry(0) = "Second", main.tvwList.Nodes(0), Nothing)
                     main.mnuProjectAdd.PerformClick()
-                    AutoAnswer.Pump(Function() answer.Seen.Count = If(entry(0) = "Broken", 2, 1), 3000)
-                    Assert.Equal("frmURL", answer.Seen(0))
+                    ' Selecting Example crawls it first, and the stub server answers that with a 404 message.
+                    Dim first As Integer = If(entry(0) = "Second", 1, 0)
+                    AutoAnswer.Pump(Function() answer.Seen.Count = If(entry(0) = "Broken", 2, 1 + first), 3000)
+                    Assert.Equal("frmURL", answer.Seen(first))
                     If entry(0) = "Broken" Then Assert.Equal("Invalid URI: The format of the URI could not be determined.", answer.Seen(1))
                 End Using
             Next
-            Assert.Equal("Example", Names(main.tvwList.Nodes))
+            Assert.Equal("Example,Second", Names(main.tvwList.Nodes))
             Dim added As mdlMain.URLItem = CType(main.tvwList.Nodes(0).Tag, mdlMain.URLItem)
             Assert.Equal("http://www.example.com/", added.URL)
             Assert.StartsWith("PriviTor  v1.0.", added.BrowserID)
@@ -195,6 +217,19 @@ Public Class ProjectTests
                                                                 CType(dialog.Controls.Find("btnOk", True)(0), Button).PerformClick()
                                                             End Sub)
                 main.tsbEdit.PerformClick()
+            End Using
+            Assert.Equal("Renamed", a.Text)
+            Assert.Equal("http://b.example/page.htm", Url(a))
+            ' A malformed address is refused with a message, and the entry keeps its old values.
+            Using answer As New AutoAnswer(DialogResult.OK, Sub(dialog As Form)
+                                                                If dialog.Name <> "frmURL" Then Return
+                                                                dialog.Controls.Find("txtDisplayName", True)(0).Text = "Broken"
+                                                                dialog.Controls.Find("txtURL", True)(0).Text = "http//nowhere"
+                                                                CType(dialog.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                                            End Sub)
+                main.tsbEdit.PerformClick()
+                AutoAnswer.Pump(Function() answer.Seen.Count = 2, 3000)
+                Assert.Equal({"frmURL", "Invalid URI: The format of the URI could not be determined."}, answer.Seen)
             End Using
             Assert.Equal("Renamed", a.Text)
             Assert.Equal("http://b.example/page.htm", Url(a))

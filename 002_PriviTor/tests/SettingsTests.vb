@@ -62,7 +62,22 @@ Public Class SettingsTests
                 main.mnuToolsOptions.PerformClick()
             End Using
             Assert.False(shown)
+
+            ' The proxy dialog takes an address without a scheme as http; Cancel keeps the saved one.
+            For Each entry As Object() In {New Object() {DialogResult.OK, "127.0.0.1:8080"}, New Object() {DialogResult.Cancel, "no proxy here"}}
+                Using answer As New AutoAnswer(CType(entry(0), DialogResult), Sub(dialog As Form)
+                                                                                  If dialog.Name = "frmOptions" Then Find(Of Button)(dialog, "btnProxy").PerformClick()
+                                                                                  If dialog.Name <> "frmProxy" Then Return
+                                                                                  Find(Of RadioButton)(dialog, "optUseProxy").Checked = True
+                                                                                  Find(Of TextBox)(dialog, "txtAddress").Text = CStr(entry(1))
+                                                                              End Sub)
+                    main.mnuToolsOptions.PerformClick()
+                    Assert.Equal({"frmOptions", "frmProxy"}, answer.Seen)
+                End Using
+                Assert.Equal("http://127.0.0.1:8080/", Value("SOFTWARE\BramezoSystems\PriviTor\Settings", "ProxyAddress"))
+            Next
         End Using
+        Registry.CurrentUser.CreateSubKey("SOFTWARE\BramezoSystems\PriviTor\Settings").DeleteValue("ProxySetting")
         Registry.CurrentUser.CreateSubKey("SOFTWARE\BramezoSystems\PriviTor\Options").SetValue("StripLinks", "True")
     End Sub
 
@@ -88,11 +103,16 @@ Public Class SettingsTests
     <Fact>
     Public Sub CheckForUpdatesAddsTheServersNewFileTypes()
         Dim types As String = Path.Combine(Path.GetTempPath(), "types" & Guid.NewGuid().ToString("N") & ".xml")
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FileTypes.xml"), types)
+        ' A comment among the types is skipped, by the update and by the table that Export and links read.
+        File.WriteAllText(types, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FileTypes.xml")).Replace("<FileVersion>", "<!-- types --><FileVersion>"))
         Registry.CurrentUser.CreateSubKey("SOFTWARE\CydeRex\PriviTor\Data").SetValue("FileTypes", types)
         Using main As New frmMain()
             main.Show()
-            main.mnuHelpUpdates.PerformClick()
+            Assert.True(main.GetFileTypes())
+            Using answer As New AutoAnswer(DialogResult.OK)
+                main.mnuHelpUpdates.PerformClick()
+                Assert.Empty(answer.Seen)
+            End Using
         End Using
         Dim merged As New XmlDocument()
         merged.Load(types)
