@@ -94,7 +94,7 @@ Friend Class frmError
         ' < Criticality >
         lblErrorCritical.SetBounds(0, txtErrorLog.Top + txtErrorLog.Height, gr.MeasureString(lblErrorCritical.Text, lblErrorCritical.Font).Width + 8, lblErrorTitle.Height)
         optError.Item(0).SetBounds(lblErrorCritical.Left + lblErrorCritical.Width + 4, lblErrorCritical.Top, gr.MeasureString(optError.Item(0).Text, optError.Item(0).Font).Width + 32, fHeight)
-        optError.Item(1).SetBounds(optError.Item(0).Left + optError.Item(1).Width, lblErrorCritical.Top, gr.MeasureString(optError.Item(1).Text, optError.Item(1).Font).Width + 24, fHeight)
+        optError.Item(1).SetBounds(optError.Item(0).Left + optError.Item(0).Width, lblErrorCritical.Top, gr.MeasureString(optError.Item(1).Text, optError.Item(1).Font).Width + 24, fHeight)
         optError.Item(2).SetBounds(optError.Item(1).Left + optError.Item(1).Width, lblErrorCritical.Top, gr.MeasureString(optError.Item(2).Text, optError.Item(2).Font).Width + 24, fHeight)
         ' The bounds set above are only a first pass. Resize computes the final heights from the
         ' measured text.
@@ -164,7 +164,8 @@ Friend Class frmError
         For i = 0 To 2
             optError.Item(i).Top = lblErrorCritical.Top
         Next i
-
+        gr.Dispose()
+        Dummy.Dispose()
     End Sub
 	Private Sub cmdSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSubmit.Click
         frmUpdate.Show()
@@ -243,17 +244,21 @@ Friend Class frmError
         Dim Out As New System.Web.HttpUtility
         Dim strError As String
 
-        cmdCancel.Enabled = False
-        cmdDetails.Enabled = False
-        cmdSubmit.Enabled = False
-        For intLoop As Integer = 0 To 2
-            optError.Item(intLoop).Enabled = False
-        Next
-        txtErrorLog.Enabled = False
-        System.Windows.Forms.Application.DoEvents()
+        ' This runs on its own thread, so the form's controls are changed, and messages pumped, on
+        ' the UI thread.
+        Me.Invoke(New MethodInvoker(Sub()
+                                        cmdCancel.Enabled = False
+                                        cmdDetails.Enabled = False
+                                        cmdSubmit.Enabled = False
+                                        For intLoop As Integer = 0 To 2
+                                            optError.Item(intLoop).Enabled = False
+                                        Next
+                                        txtErrorLog.Enabled = False
+                                        System.Windows.Forms.Application.DoEvents()
+                                    End Sub))
 
         frmUpdate.UpdateMessage("Locating server...")
-        System.Windows.Forms.Application.DoEvents()
+        Me.Invoke(New MethodInvoker(AddressOf System.Windows.Forms.Application.DoEvents))
 
         Dim strURL As String = "http://errors.example/ErrorSubmit.aspx"
 
@@ -266,7 +271,7 @@ Friend Class frmError
         ' Source. Each missing step falls back to "Uknown".
         If sMessage.TargetSite Is Nothing Then
             strFunc = "Uknown"
-            If sMessage.InnerException Is Nothing Then
+            If sMessage.InnerException Is Nothing OrElse sMessage.InnerException.TargetSite Is Nothing Then
                 If sMessage.Source Is Nothing Then
                     strAss = "Uknown"
                 Else
@@ -292,7 +297,7 @@ Friend Class frmError
 
         Try
             frmUpdate.UpdateMessage("Sending error information...")
-            System.Windows.Forms.Application.DoEvents()
+            Me.Invoke(New MethodInvoker(AddressOf System.Windows.Forms.Application.DoEvents))
 
             objRequest.Method = "POST"
             ' NEXT CREATE A CONTENTTYPE HEADER FOR THE REQUEST
@@ -308,7 +313,7 @@ Friend Class frmError
             sw.Close()
 
             frmUpdate.UpdateMessage("Receiving response...")
-            System.Windows.Forms.Application.DoEvents()
+            Me.Invoke(New MethodInvoker(AddressOf System.Windows.Forms.Application.DoEvents))
 
             Dim Response As System.Net.HttpWebResponse = objRequest.GetResponse
 
@@ -340,16 +345,18 @@ Friend Class frmError
             Exit Sub
         End Try
         frmUpdate.UpdateMessage("Closing process...")
-        System.Windows.Forms.Application.DoEvents()
+        Me.Invoke(New MethodInvoker(AddressOf System.Windows.Forms.Application.DoEvents))
 
-        cmdCancel.Enabled = True
-        cmdDetails.Enabled = True
-        cmdSubmit.Enabled = True
-        For intLoop As Integer = 0 To 2
-            optError.Item(intLoop).Enabled = True
-        Next
-        txtErrorLog.Enabled = True
-        System.Windows.Forms.Application.DoEvents()
+        Me.Invoke(New MethodInvoker(Sub()
+                                        cmdCancel.Enabled = True
+                                        cmdDetails.Enabled = True
+                                        cmdSubmit.Enabled = True
+                                        For intLoop As Integer = 0 To 2
+                                            optError.Item(intLoop).Enabled = True
+                                        Next
+                                        txtErrorLog.Enabled = True
+                                        System.Windows.Forms.Application.DoEvents()
+                                    End Sub))
     End Sub
 
     Private Sub frmError_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

@@ -86,7 +86,7 @@ Public Module mdlMain
             Loop
 
             ' The end marker is written only when an exception was given.
-            GetSystemData = GetSystemData & "---------- (end)"
+            GetSystemData = GetSystemData & "---------- (end)" & vbCrLf & vbCrLf
 
         End If
 

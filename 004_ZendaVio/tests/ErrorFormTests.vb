@@ -105,6 +105,14 @@ Public Class ErrorFormTests
         Assert.Contains("Message: Submitted error" & vbLf, log)
         Assert.Contains("UserCritical: False,True,False", log)
         Assert.Contains("UserDescription: I was opening a project", log)
+
+        ' Neither an exception that was never thrown nor its inner one has a target site; it is sent all the same.
+        NotifyErrorMessage(New InvalidOperationException("Never thrown", New Exception("inner")))
+        Using answer As New AutoAnswer(DialogResult.OK)
+            frmError.DefInstance.cmdSubmit.PerformClick()
+            Assert.Equal({"The error transaction has completed successfully!"}, answer.Seen)
+        End Using
+        Assert.Contains("Message: Never thrown" & vbLf, File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("STUB_LOGS"), "errors.log")))
     End Sub
 
     <Fact>

@@ -109,6 +109,7 @@ namespace ZalnoFen {
 
 			//init value
 			NewVersion = false;
+			mEx = null;
 
 			//valid app
 			if (appName.Length > 0 & appMajor > 0) {
@@ -185,6 +186,9 @@ namespace ZalnoFen {
 
 					bSuccess = false;
 					mEx = exc;
+					if (reader != null) {
+						reader.Close();
+					}
 
 					ProjectData.ClearProjectError();
 				}
@@ -272,6 +276,9 @@ namespace ZalnoFen {
 
 					bSuccess = false;
 					mEx = exc;
+					if (reader != null) {
+						reader.Close();
+					}
 
 					throw mEx;
 				}
