@@ -21,6 +21,7 @@ Partial Public Class CFormMain
             m_cPrimaryURL.Text = regRead.GetValue("PrimaryURL").ToString
             m_cBackupURL.Text = regRead.GetValue("BackupURL").ToString
             m_cContextID.Text = regRead.GetValue("ContextID").ToString
+            regRead.Close()
         End If
 
         ' An empty primary URL, on first run or when saved blank, falls back to the sample
@@ -40,6 +41,7 @@ Partial Public Class CFormMain
             regWrite.SetValue("PrimaryURL", m_cPrimaryURL.Text)
             regWrite.SetValue("BackupURL", m_cBackupURL.Text)
             regWrite.SetValue("ContextID", m_cContextID.Text)
+            regWrite.Close()
         End If
     End Sub
 

@@ -163,6 +163,9 @@ Public Class HelpTests
         fromXml.SetData("<R><S><SearchResults><Rank>7</Rank><Image>i</Image><Type>t</Type><Frame>f</Frame><URL>u</URL><Summary>s</Summary><Title>T</Title></SearchResults></S></R>")
         Assert.Equal(7, fromXml.NextItem().m_nRank)
         Assert.Throws(Of NullReferenceException)(Function() New CRoboEngineWindow().SetData("<Other/>"))
+
+        ' Each check gives its connection back, so later checks of the same server are answered too.
+        Assert.Equal({True, True, True}, Enumerable.Range(1, 3).Select(Function(i) engine.IsServerOnline("help.example")).ToArray())
     End Sub
 
     <Fact>

@@ -9,6 +9,7 @@ namespace SHDocVw
     public interface IWebBrowserApp
     {
         int HWND { get; }
+        bool Visible { get; set; }
         void Navigate(string URL, ref object Flags, ref object TargetFrameName, ref object PostData, ref object Headers);
     }
 
@@ -25,6 +26,8 @@ namespace SHDocVw
         {
             get { return hwnd; }
         }
+
+        public bool Visible { get; set; }
 
         public void Navigate(string URL, ref object Flags, ref object TargetFrameName, ref object PostData, ref object Headers)
         {

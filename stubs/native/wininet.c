@@ -16,7 +16,7 @@
 static struct { int used; long status; } handles[HANDLES];
 
 /* Connected through a network interface that is up (other than loopback) or through a proxy. */
-int32_t InternetGetConnectedState(int64_t *flags, int64_t reserved)
+int32_t InternetGetConnectedState(int32_t *flags, int32_t reserved)
 {
     struct ifaddrs *list, *a;
     *flags = 0;

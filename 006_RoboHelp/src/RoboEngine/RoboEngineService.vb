@@ -78,6 +78,7 @@ Namespace RoboEngine
 		      If (Not IsNothing(httpRes)) And (httpRes.StatusCode = System.Net.HttpStatusCode.OK) Then
 		        bRetVal = True
 		      End If
+		      httpRes.Close()
 		    Catch
 		      bRetVal = False
 

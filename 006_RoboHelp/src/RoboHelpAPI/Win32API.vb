@@ -21,6 +21,8 @@ Namespace RoboHelpAPI
 				Try
 					If IsNothing(m_cExplorer)
 						m_cExplorer = New SHDocVw.InternetExplorerClass()
+						' An automation browser starts hidden.
+						m_cExplorer.Visible = True
 					End If
 					If IsNothing(m_cBrowser)
 						m_cBrowser = m_cExplorer
@@ -28,8 +30,14 @@ Namespace RoboHelpAPI
 				Catch
 				End Try
 				If Not (IsNothing(m_cBrowser))
+					' A browser that the user has closed fails here; the next pass makes a new one.
+					Try
 						nHwnd = m_cBrowser.HWND()
 						Exit For
+					Catch
+						m_cExplorer = Nothing
+						m_cBrowser = Nothing
+					End Try
 				End If
 
 			Next
@@ -78,8 +86,8 @@ Namespace RoboHelpAPI
     ByRef dwData As HH_FTS_QUERY) As Integer
 
 	Declare Function InternetGetConnectedState Lib "wininet.dll" ( _
-      ByRef nFlags As Long, _
-      ByVal nReserved As Long) As Boolean
+      ByRef nFlags As Integer, _
+      ByVal nReserved As Integer) As Boolean
 
 	Declare Function InternetOpen Lib "wininet.dll" ( _
    ByVal strAgent As String, _
@@ -150,11 +158,11 @@ End Class
 			"var strWindowName='<%strWindowName%>';" & _
 			"var strURL='<%strURL%>';" & _
 			"var strProps='';" & _
-			"if(bUseProp==1)" & _
+			"if(bUseProp==1){" & _
 			"strProps+='left='+fnGetHorzSize(nLeft, bLeftPercent);" & _
 			"strProps+=',top='+fnGetVertSize(nTop, bTopPercent);" & _
 			"strProps+=',width='+fnGetHorzSize(nWidth, bWidthPercent);" & _
-			"strProps+=',height='+fnGetVertSize(nHeight, bHeightPercent);" & _
+			"strProps+=',height='+fnGetVertSize(nHeight, bHeightPercent);}" & _
 			"if(bToolbar==1)" & vbTab & _
 			"strProps+=',toolbar=1';" & _
 			"if(bLocation)" & _
@@ -235,7 +243,7 @@ End Class
 
 		Private Function Init() As Boolean
 
-			Dim nFlags As Long = 0
+			Dim nFlags As Integer = 0
 
 			If CWin32API.InternetGetConnectedState(nFlags, 0) = 0 Or ((nFlags And CWin32API.INTERNET_CONNECTION_MODEM) <> 0) Then
 				m_bUseServer = False
@@ -702,7 +710,7 @@ End Class
 				cBrowser.Navigate(strURL, objLink, objLink, objLink, objLink)
 			End If
 
-			Return True
+			Return Not IsNothing(cBrowser)
 
 		End Function
 
