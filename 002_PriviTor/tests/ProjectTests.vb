@@ -117,6 +117,7 @@ Public Class ProjectTests
                 Assert.Equal(2, answer.Seen.Count)
             End Using
         End Using
+        Registry.CurrentUser.CreateSubKey("SOFTWARE\BramezoSystems\PriviTor\Options").SetValue("DisplayGraphics", "False")
     End Sub
 
     <Fact>

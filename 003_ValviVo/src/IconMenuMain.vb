@@ -18,7 +18,7 @@ Public Module IconMenuMain
     Friend HighlightFontColor As Color = Color.FromKnownColor(KnownColor.HighlightText)
     Friend FontColor_Enabled As Color = Color.FromKnownColor(KnownColor.MenuText)
     Friend MenuIconColor As Color = Color.FromKnownColor(KnownColor.Menu)
-    Friend FontColor_Disabled As Color = Color.FromKnownColor(KnownColor.InactiveCaption)
+    Friend FontColor_Disabled As Color = Color.FromKnownColor(KnownColor.GrayText)
     Friend MenuColor As Color = Color.FromKnownColor(KnownColor.Menu)
     Friend SepLeftColor As Color = Color.FromKnownColor(KnownColor.Window)
     Friend SepRightColor As Color = Color.FromKnownColor(KnownColor.Window)

@@ -54,8 +54,9 @@ Public Class OpacityLabel : Inherits Label
                 e.Graphics.DrawImage(Parent.BackgroundImage, New _
                 Rectangle(0, 0, Width, Height), Left, Top, Width, Height, GraphicsUnit.Pixel)
             Else
-                e.Graphics.FillRectangle(New SolidBrush(Parent.BackColor), _
-                New Rectangle(0, 0, Width, Height))
+                Using b As New SolidBrush(Parent.BackColor)
+                    e.Graphics.FillRectangle(b, New Rectangle(0, 0, Width, Height))
+                End Using
             End If
         Else
             MyBase.OnPaint(e)
@@ -86,6 +87,9 @@ Public Class OpacityLabel : Inherits Label
 
             e.Graphics.DrawImage(bmpOrg, New Rectangle(0, 0, Width, Height), _
             0, 0, Width, Height, GraphicsUnit.Pixel, imageAttributes)
+            g.Dispose()
+            bmpOrg.Dispose()
+            imageAttributes.Dispose()
         End If
 
         ' With no text or zero opacity the text layer would add nothing.
@@ -176,6 +180,7 @@ Public Class OpacityLabel : Inherits Label
     ''' The copied backdrop depends on Left and Top, so a move needs a repaint.
     ''' </summary>
     Protected Overrides Sub OnMove(ByVal e As System.EventArgs)
+        MyBase.OnMove(e)
         Invalidate()
     End Sub
 

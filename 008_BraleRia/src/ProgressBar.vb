@@ -44,7 +44,7 @@ Public Class ProgressBar
                     ' stored in the Integer width. Example: a 150-pixel control gives
                     ' Reaction.Width 149, and with MaxValue 100 and Bar2EndValue 30, 1.49 * 30 =
                     ' 44.7 becomes 45.
-                    Bar2.Width = (Reaction.Width / m_MaxNum) * m_Bar2EndNum
+                    Bar2.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * m_Bar2EndNum)
                 Else
                     ' A zero-sized rectangle makes the LinearGradientBrush constructor throw, and
                     ' brushes are built even for hidden parts, so a hidden part keeps a 1-pixel
@@ -60,7 +60,7 @@ Public Class ProgressBar
                 End If
 
                 If Not m_Bar1EndNum - m_Bar2EndNum <= 0 Then
-                    Bar1.Width = (Reaction.Width / m_MaxNum) * (m_Bar1EndNum - m_Bar2EndNum)
+                    Bar1.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * (m_Bar1EndNum - m_Bar2EndNum))
                 Else
                     Bar1.Width = 1
                     DrawBar1 = False
@@ -82,7 +82,7 @@ Public Class ProgressBar
             Else
                 Bar1.X = Reaction.X
                 If Not m_Bar1EndNum <= 0 Then
-                    Bar1.Width = (Reaction.Width / m_MaxNum) * m_Bar1EndNum
+                    Bar1.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * m_Bar1EndNum)
                 Else
                     Bar1.Width = 1
                     DrawBar1 = False
@@ -93,7 +93,7 @@ Public Class ProgressBar
                     Bar2.X = 0
                 End If
                 If Not m_Bar2EndNum - m_Bar1EndNum <= 0 Then
-                    Bar2.Width = (Reaction.Width / m_MaxNum) * (m_Bar2EndNum - m_Bar1EndNum)
+                    Bar2.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * (m_Bar2EndNum - m_Bar1EndNum))
                 Else
                     Bar2.Width = 1
                     DrawBar2 = False
@@ -101,10 +101,10 @@ Public Class ProgressBar
                 If DrawBar2 Then
                     Remaining.X = Bar2.Width + Bar2.X
                 Else
-                    Remaining.X = 0
+                    Remaining.X = Bar2.X
                 End If
-                If Reaction.Width - (Bar2.Width + Bar2.X) > 0 Then
-                    Remaining.Width = Reaction.Width - (Bar2.Width + Bar2.X)
+                If Reaction.Width - Remaining.X > 0 Then
+                    Remaining.Width = Reaction.Width - Remaining.X
                 Else
                     Remaining.Width = 1
                     DrawRemaining = False
@@ -144,13 +144,13 @@ Public Class ProgressBar
                     Bar1.Height = 1
                     DrawBar1 = False
                 End If
-                If DrawBar2 Then
+                If DrawBar1 Then
                     Remaining.Y = m_Bar1EndNum
                 Else
                     Remaining.Y = 0
                 End If
-                If Reaction.Height - m_Bar1EndNum > 0 Then
-                    Remaining.Height = Reaction.Height - m_Bar1EndNum
+                If m_MaxNum - m_Bar1EndNum > 0 Then
+                    Remaining.Height = m_MaxNum - m_Bar1EndNum
                 Else
                     Remaining.Height = 1
                     DrawRemaining = False
@@ -177,10 +177,10 @@ Public Class ProgressBar
                 If DrawBar2 Then
                     Remaining.Y = m_Bar2EndNum
                 Else
-                    Remaining.Y = 0
+                    Remaining.Y = Bar2.Y
                 End If
-                If Reaction.Height - m_Bar2EndNum > 0 Then
-                    Remaining.Height = Reaction.Height - m_Bar2EndNum
+                If m_MaxNum - Remaining.Y > 0 Then
+                    Remaining.Height = m_MaxNum - Remaining.Y
                 Else
                     Remaining.Height = 1
                     DrawRemaining = False
@@ -190,19 +190,23 @@ Public Class ProgressBar
 
             Dim BigSize As Rectangle
             BigSize = Me.Bounds
-            Reaction.Width = BigSize.Height - 2
+            Reaction.Width = BigSize.Width - 1
 
+            ' Positions are in value units too, so they are scaled alike.
+            Bar1.Y = (Reaction.Height / m_MaxNum) * Bar1.Y
+            Bar2.Y = (Reaction.Height / m_MaxNum) * Bar2.Y
+            Remaining.Y = (Reaction.Height / m_MaxNum) * Remaining.Y
             ' Only parts that will be drawn are scaled by Reaction.Height / MaxValue. The 1-pixel
             ' placeholders for hidden parts keep their size so brush creation still gets a
             ' non-empty rectangle.
             If DrawBar1 Then
-                Bar1.Height = (Reaction.Height / m_MaxNum) * Bar1.Height
+                Bar1.Height = Math.Max(1, (Reaction.Height / m_MaxNum) * Bar1.Height)
             End If
             If DrawBar2 Then
-                Bar2.Height = (Reaction.Height / m_MaxNum) * Bar2.Height
+                Bar2.Height = Math.Max(1, (Reaction.Height / m_MaxNum) * Bar2.Height)
             End If
             If DrawRemaining Then
-                Remaining.Height = (Reaction.Height / m_MaxNum) * Remaining.Height
+                Remaining.Height = Math.Max(1, (Reaction.Height / m_MaxNum) * Remaining.Height)
             End If
         End If
 

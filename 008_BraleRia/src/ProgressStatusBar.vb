@@ -131,15 +131,16 @@ Public Class ProgressStatusBar : Inherits StatusBar
 
 	Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
 
-		' The rectangle below is shrunk by one pixel. A 1-pixel clip would leave zero width or
+		' The rectangle below is shrunk by one pixel. A 1-pixel bar would leave zero width or
 		' height, and LinearGradientBrush throws on an empty rectangle.
-		If (e.ClipRectangle.Width <= 1) Then Return
-		If (e.ClipRectangle.Height <= 1) Then Return
+		If (Me.ClientRectangle.Width <= 1) Then Return
+		If (Me.ClientRectangle.Height <= 1) Then Return
 
-		' DrawRectangle covers width + 1 pixels. A 200x22 clip becomes 199x21, so the border stays
-		' on pixels 0 to 199.
-		Dim rect As New Rectangle(e.ClipRectangle.Left, e.ClipRectangle.Top, _
-		e.ClipRectangle.Width - 1, e.ClipRectangle.Height - 1)
+		' The whole bar is drawn, whatever part of it is invalid, so a partial repaint gives the same
+		' gradient and border. DrawRectangle covers width + 1 pixels. A 200x22 bar becomes 199x21,
+		' so the border stays on pixels 0 to 199.
+		Dim rect As New Rectangle(Me.ClientRectangle.Left, Me.ClientRectangle.Top, _
+		Me.ClientRectangle.Width - 1, Me.ClientRectangle.Height - 1)
 
 
 		'Background
@@ -218,8 +219,11 @@ Public Class ProgressStatusBar : Inherits StatusBar
 			- sbdevent.Graphics.MeasureString("AWXZqypjg", sbdevent.Font).Height)) / 2)
 
 			' In VB, Nothing compares equal to "", so both empty and null text skip drawing.
-			If sbdevent.Panel.Text <> "" Then _
-			sbdevent.Graphics.DrawString(sbdevent.Panel.Text, sbdevent.Font, New SolidBrush(m_ForeColor), sbdevent.Bounds.X, YT)
+			If sbdevent.Panel.Text <> "" Then
+				Using br As New SolidBrush(m_ForeColor)
+					sbdevent.Graphics.DrawString(sbdevent.Panel.Text, sbdevent.Font, br, sbdevent.Bounds.X, YT)
+				End Using
+			End If
 
 			If m_ShowTextPanelBorder Then
 				Dim pn As New Pen(m_PanelBorderColor)

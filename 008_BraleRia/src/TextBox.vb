@@ -109,17 +109,17 @@ Public Class TextBox
         Get
             Dim FormatSupported As Boolean = False
 
-            If clipFormat.Name Is DataFormats.Html Then
+            If clipFormat.Name = DataFormats.Html Then
                 FormatSupported = True
-            ElseIf clipFormat.Name Is DataFormats.OemText Then
+            ElseIf clipFormat.Name = DataFormats.OemText Then
                 FormatSupported = True
-            ElseIf clipFormat.Name Is DataFormats.Rtf Then
+            ElseIf clipFormat.Name = DataFormats.Rtf Then
                 FormatSupported = True
-            ElseIf clipFormat.Name Is DataFormats.StringFormat Then
+            ElseIf clipFormat.Name = DataFormats.StringFormat Then
                 FormatSupported = True
-            ElseIf clipFormat.Name Is DataFormats.Text Then
+            ElseIf clipFormat.Name = DataFormats.Text Then
                 FormatSupported = True
-            ElseIf clipFormat.Name Is DataFormats.UnicodeText Then
+            ElseIf clipFormat.Name = DataFormats.UnicodeText Then
                 FormatSupported = True
             End If
 
@@ -177,6 +177,7 @@ Public Class TextBox
 
                 ' Specify the message was processed 
                 m.Result = New System.IntPtr(1)
+                Return
             End If
         End If
 
@@ -246,6 +247,9 @@ Public Class TextBox
             NativeMethods.SelectObject(hPrevBitmap, hBitmap)
 
             NativeMethods.DeleteObject(hBitmap)
+            p.Dispose()
+            rgn.Dispose()
+            g.Dispose()
             bm.Dispose()
         End With
 
@@ -268,7 +272,7 @@ Public Class TextBox
         ' Create a Region that incorporates both the window and 
         ' client rectangles 
         rgn = New Region(rWindow)
-        rgn.Complement(rClient)
+        rgn.Exclude(rClient)
 
         ' Get the Graphics object for the control so we can use the Graphics.GetHrgn 
         ' method. You could also use DC object obtained from calling 
@@ -277,6 +281,7 @@ Public Class TextBox
         ' The returned region handle belongs to the caller; WndProc deletes it after DefWndProc
         ' has used it.
         rWin = rgn.GetHrgn(windowGraphics)
+        windowGraphics.Dispose()
         rgn.Dispose()
         Return rWin
     End Function

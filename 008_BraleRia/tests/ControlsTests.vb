@@ -67,6 +67,23 @@ Public Class ControlsTests
         Assert.Equal(40, bar.MaxValue)
         bar.MaxValue = 500
         Assert.Equal(20, bar.Bar1EndValue)
+
+        ' Painted with MaxValue 100, each part lies where its values put it: Bar1 red, Bar2 green,
+        ' the rest blue, on a vertical bar of 50 pixels and a horizontal one of 200.
+        Dim painted As Func(Of ProgressBar.LayoutType, Size, Integer, Integer, Bitmap) =
+            Function(layout, size, bar1, bar2)
+                Dim shown As New BraleRia.ProgressBar() With {.LayOut = layout, .Size = size, .MaxValue = 100, .Bar1EndValue = bar1, .Bar2EndValue = bar2,
+                    .Bar1Color1 = Color.Red, .Bar1Color2 = Color.Red, .Bar1BorderColor = Color.Red, .Bar2Color1 = Color.Lime, .Bar2Color2 = Color.Lime,
+                    .Bar2BorderColor = Color.Lime, .BackColor1 = Color.Blue, .BackColor2 = Color.Blue}
+                Dim image As New Bitmap(size.Width, size.Height)
+                shown.DrawToBitmap(image, New Rectangle(Point.Empty, size))
+                Return image
+            End Function
+        Dim vertical As Bitmap = painted(ProgressBar.LayoutType.Verticle, New Size(20, 51), 50, 20)
+        Assert.Equal({Color.Red.ToArgb(), Color.Blue.ToArgb()}, {vertical.GetPixel(10, 12).ToArgb(), vertical.GetPixel(10, 40).ToArgb()})
+        Assert.Equal(Color.Blue.ToArgb(), painted(ProgressBar.LayoutType.Verticle, New Size(20, 51), 50, 0).GetPixel(10, 40).ToArgb())
+        Assert.Equal(Color.Blue.ToArgb(), painted(ProgressBar.LayoutType.Horizontal, New Size(201, 20), 50, 50).GetPixel(150, 10).ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), painted(ProgressBar.LayoutType.Horizontal, New Size(50, 20), 1, 0).GetPixel(0, 10).ToArgb())
     End Sub
 
     <Fact>
@@ -128,6 +145,14 @@ Public Class ControlsTests
                                        bar.ProgressBarVisible = False
                                        Assert.False(bar.ProgressBarVisible)
                                    End Sub))
+
+        ' A repaint of a slice paints that slice of the whole bar, with no border of its own inside it.
+        Using bar As New ProgressStatusBar() With {.Size = New Size(300, 22), .BorderColor = Color.Red, .BackColor = Color.Blue, .BackColor2 = Color.Blue,
+                                                   .ShowTextPanelBorder = False, .ShowProgressBarPanelBorder = False, .SizingGrip = False},
+              image As New Bitmap(300, 22), g As Graphics = Graphics.FromImage(image)
+            GetType(Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New PaintEventArgs(g, New Rectangle(100, 0, 50, 22))})
+            Assert.Equal(Color.Blue.ToArgb(), image.GetPixel(100, 11).ToArgb())
+        End Using
     End Sub
 
 End Class
