@@ -66,7 +66,7 @@ Partial Friend Class frmUpdate
     ''' </summary>
     Private Sub frmUpdate_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
-        Dim ServerUpdated As Boolean = False
+        Dim LayoutChanged As Boolean = False
 
         ' Font and location.
         ' Assign the new font if needed
@@ -77,7 +77,7 @@ Partial Friend Class frmUpdate
             lblHeader.Height = e.Graphics.MeasureString("WXqypjg", Me.WebStatus.HeaderFont).Height
             ' The message sits 4 px below the header and moves whenever the header height changes.
             lblMessage.Top = lblHeader.Top + lblHeader.Height + 4
-            ServerUpdated = True
+            LayoutChanged = True
         End If
         If Me.lblHeader.TextAlign <> Me.WebStatus.HeaderPosition Then
             lblHeader.TextAlign = Me.WebStatus.HeaderPosition
@@ -93,7 +93,7 @@ Partial Friend Class frmUpdate
         If Me.lblMessage.Font IsNot Me.WebStatus.MessageFont Then
             lblMessage.Font = Me.WebStatus.MessageFont
             lblMessage.Height = e.Graphics.MeasureString("WXqypjg", Me.WebStatus.MessageFont).Height
-            ServerUpdated = True
+            LayoutChanged = True
         End If
         If Me.lblMessage.TextAlign <> Me.WebStatus.MessagePosition Then
             lblMessage.TextAlign = Me.WebStatus.MessagePosition
@@ -106,18 +106,18 @@ Partial Friend Class frmUpdate
         End If
 
         ' Images, static
-        If ServerUpdated Then
+        If LayoutChanged Then
             pctLapTop.SetBounds(Me.lblHeader.Left, Me.lblMessage.Top + Me.lblMessage.Height + 4, Me.pctLapTop.Image.Width, Me.pctLapTop.Image.Height)
             ' Dots are 16 px high, so this is the laptop's vertical centre minus 8. For top 52 and
             ' height 92: (92 + 104) / 2 - 8 = 90.
-            Dim hh As Integer = (pctLapTop.Height + pctLapTop.Top * 2) / 2 - 8
+            Dim DotTop As Integer = (pctLapTop.Height + pctLapTop.Top * 2) / 2 - 8
             ' Each dot is 16 px wide with an 8 px gap. With the laptop at x = 4 the dots start at
             ' 84, 108, 132, 156 and 180, and the server at 204.
-            pctDot1.SetBounds(Me.pctLapTop.Left + 80, hh, 16, 16)
-            pctDot2.SetBounds(Me.pctDot1.Left + Me.pctDot1.Width + 8, hh, 16, 16)
-            pctDot3.SetBounds(Me.pctDot2.Left + Me.pctDot2.Width + 8, hh, 16, 16)
-            pctDot4.SetBounds(Me.pctDot3.Left + Me.pctDot3.Width + 8, hh, 16, 16)
-            pctDot5.SetBounds(Me.pctDot4.Left + Me.pctDot4.Width + 8, hh, 16, 16)
+            pctDot1.SetBounds(Me.pctLapTop.Left + 80, DotTop, 16, 16)
+            pctDot2.SetBounds(Me.pctDot1.Left + Me.pctDot1.Width + 8, DotTop, 16, 16)
+            pctDot3.SetBounds(Me.pctDot2.Left + Me.pctDot2.Width + 8, DotTop, 16, 16)
+            pctDot4.SetBounds(Me.pctDot3.Left + Me.pctDot3.Width + 8, DotTop, 16, 16)
+            pctDot5.SetBounds(Me.pctDot4.Left + Me.pctDot4.Width + 8, DotTop, 16, 16)
             pctServer.SetBounds(Me.pctDot5.Left + Me.pctDot5.Width + 8, pctLapTop.Top, pctServer.Image.Width, pctServer.Image.Height)
 
             ' ClientSpacing is negative because it is the frame and title height. Subtracting it
