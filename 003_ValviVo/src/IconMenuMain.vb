@@ -1,7 +1,3 @@
-Imports System.Drawing
-Imports System.Drawing.Drawing2D
-Imports System.Windows.Forms.Design
-
 ''' <summary>
 ''' Fields are mutable and module-wide, so a change here applies to every menu drawn afterwards.
 ''' </summary>
