@@ -65,25 +65,19 @@ namespace WelviLin
 
         public static byte[] TextToBinary(string sData)
         {
-            byte[] bTextToBinary = null;
-
             // ASCII encoding turns any character above 127 into '?', so such text does not survive
             // a round trip.
-            System.Text.ASCIIEncoding enc = new System.Text.ASCIIEncoding();
+            ASCIIEncoding enc = new ASCIIEncoding();
 
-            bTextToBinary = enc.GetBytes(sData);
-
-            return bTextToBinary;
+            return enc.GetBytes(sData);
         }
 
 
         public static string BinaryToText(byte[] bData)
         {
-            System.Text.ASCIIEncoding enc = new System.Text.ASCIIEncoding();
+            ASCIIEncoding enc = new ASCIIEncoding();
 
-            string sBinaryToText = enc.GetString(bData);
-
-            return sBinaryToText;
+            return enc.GetString(bData);
         }
 
         /// <summary>
@@ -93,11 +87,9 @@ namespace WelviLin
         /// <returns>byte array</returns>
         public static byte[] ObjecttoBinary(object Obj)
         {
-            byte[] bObjTobinary = null;
-
             IntPtr p = Marshal.AllocHGlobal(Marshal.SizeOf(Obj));
 
-            bObjTobinary = new byte[(Marshal.SizeOf(Obj))];
+            byte[] bObjTobinary = new byte[Marshal.SizeOf(Obj)];
 
             // The block was just allocated and holds no old structure, so there is nothing to
             // release first.
@@ -118,15 +110,11 @@ namespace WelviLin
         /// <returns>An object that contains the contents of the byte array in structure format</returns>
         public static object BinarytoObject(byte[] ByteArray, Type ObjectType)
         {
-            object oBinarytoObject = null;
-
-            GCHandle gc;
-
             // The array is pinned so the collector cannot move it while PtrToStructure reads it.
             // It must hold at least the marshaled size of ObjectType.
-            gc = GCHandle.Alloc(ByteArray, GCHandleType.Pinned);
+            GCHandle gc = GCHandle.Alloc(ByteArray, GCHandleType.Pinned);
 
-            oBinarytoObject = Marshal.PtrToStructure(gc.AddrOfPinnedObject(), ObjectType);
+            object oBinarytoObject = Marshal.PtrToStructure(gc.AddrOfPinnedObject(), ObjectType);
 
             gc.Free();
 
@@ -156,7 +144,7 @@ namespace WelviLin
                 // 255}, and an empty string gives an empty array. With an odd length, the last
                 // single digit becomes its own byte, so "ABC" gives {171, 12}.
                 vaBinaryValue = (byte[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(vaBinaryValue, new byte[i / 2 + 1]);
-                vaBinaryValue[(int)Math.Round((double)i / 2)] = (byte)Math.Round(Microsoft.VisualBasic.Conversion.Val("&H" + Microsoft.VisualBasic.Strings.Mid(sHexValue, i + 1, 2)));
+                vaBinaryValue[i / 2] = (byte)Math.Round(Microsoft.VisualBasic.Conversion.Val("&H" + Microsoft.VisualBasic.Strings.Mid(sHexValue, i + 1, 2)));
             }
             return vaBinaryValue;
         }
@@ -167,14 +155,7 @@ namespace WelviLin
             string sEmailPattern = "^([a-zA-Z0-9_\\-\\.]+)@((\\[[0-9]{1,3}\\.[0-9]{1,3}\\.[0-9]{1,3}\\.)|(([a-zA-Z0-9\\-]+\\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\\]?)$";
             Regex objEmail = new Regex(sEmailPattern);
 
-            if (objEmail.IsMatch(sEmail))
-            {
-                return true;
-            }
-            else
-            {
-                return false;
-            }
+            return objEmail.IsMatch(sEmail);
         }
     }
 }
