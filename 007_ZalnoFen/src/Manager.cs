@@ -1,10 +1,10 @@
 using System;
 using System.IO;
+using System.Net;
 using System.Text;
 using System.Threading;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace ZalnoFen {
 	public class Manager {
@@ -34,7 +34,6 @@ namespace ZalnoFen {
 
 		public bool CheckUpdate(bool WebBased = false) {
 			bool functionReturnValue = false;
-			functionReturnValue = false;
 
 			//create new progress window
 			if (WebBased == false) {
@@ -48,11 +47,9 @@ namespace ZalnoFen {
 				//perform lookup
 				try {
 					thrCheck = new Thread(new ThreadStart(PerformLookUpClient));
-					Thread argthr = thrCheck;
-					argthr.Name = "LookUp";
-					argthr.Priority = ThreadPriority.Normal;
-					argthr.Start();
-					argthr = null;
+					thrCheck.Name = "LookUp";
+					thrCheck.Priority = ThreadPriority.Normal;
+					thrCheck.Start();
 
 					while (!(thrCheck.ThreadState == System.Threading.ThreadState.Aborted | thrCheck.ThreadState == System.Threading.ThreadState.Stopped)) {
 						Application.DoEvents();
@@ -68,17 +65,13 @@ namespace ZalnoFen {
 					functionReturnValue = NewVersion;
 					Application.DoEvents();
 				} catch (Exception ex) {
-					ProjectData.SetProjectError(ex);
-					Exception exc2 = ex;
 					frmUpdate.Cancel();
 					Application.DoEvents();
 
-					Interaction.MsgBox("Could not locate update server!\r\n\r\n" + exc2.Message + "\r\n\r\nPlease make certain you are connected to the internet and your firewall is not prohibiting access.", Microsoft.VisualBasic.MsgBoxStyle.Information, "Cannot locate update manager");
-
-					ProjectData.ClearProjectError();
+					Interaction.MsgBox("Could not locate update server!\r\n\r\n" + ex.Message + "\r\n\r\nPlease make certain you are connected to the internet and your firewall is not prohibiting access.", MsgBoxStyle.Information, "Cannot locate update manager");
 				}
 			} else {
-				//perform web based lookuup
+				//perform web based lookup
 				try {
 					PerformLookUpWeb();
 
@@ -88,12 +81,10 @@ namespace ZalnoFen {
 
 					functionReturnValue = NewVersion;
 				} catch (Exception ex) {
-					ProjectData.SetProjectError(ex);
-					Exception exc = ex;
 					if (mEx != null) {
 						throw mEx;
 					} else {
-						throw new Exception("Could not locate update server!\r\n\r\n" + exc.Message + "\r\n\r\nPlease make certain your server is connected to the internet and your firewall is not prohibiting access.");
+						throw new Exception("Could not locate update server!\r\n\r\n" + ex.Message + "\r\n\r\nPlease make certain your server is connected to the internet and your firewall is not prohibiting access.");
 					}
 				}
 			}
@@ -114,10 +105,10 @@ namespace ZalnoFen {
 			//valid app
 			if (appName.Length > 0 & appMajor > 0) {
 				//create web request
-				System.Net.HttpWebRequest req = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(lcUrl);
+				HttpWebRequest req = (HttpWebRequest)WebRequest.Create(lcUrl);
 
 				//write
-				sSend = "Name=" + System.Web.HttpUtility.UrlEncode(appName.ToString());
+				sSend = "Name=" + System.Web.HttpUtility.UrlEncode(appName);
 				sSend = sSend + "&Major=" + System.Web.HttpUtility.UrlEncode(appMajor.ToString());
 				sSend = sSend + "&Minor=" + System.Web.HttpUtility.UrlEncode(appMinor.ToString());
 				if (appRevision > 0) {
@@ -129,22 +120,22 @@ namespace ZalnoFen {
 
 				try {
 					//assign
-					((System.Net.HttpWebRequest)req).Method = "POST";
-					((System.Net.HttpWebRequest)req).ContentType = "application/x-www-form-urlencoded";
-					((System.Net.HttpWebRequest)req).ContentLength = sSend.Length;
+					req.Method = "POST";
+					req.ContentType = "application/x-www-form-urlencoded";
+					req.ContentLength = sSend.Length;
 
-					StreamWriter writer = new StreamWriter(((System.Net.HttpWebRequest)req).GetRequestStream());
+					StreamWriter writer = new StreamWriter(req.GetRequestStream());
 					writer.Write(sSend);
 					writer.Close();
 
 					//read
 					enc = Encoding.GetEncoding(1252);
-					System.Net.HttpWebResponse tmp = (System.Net.HttpWebResponse)((System.Net.HttpWebRequest)req).GetResponse();
-					reader = new StreamReader(tmp.GetResponseStream(), enc);
+					HttpWebResponse response = (HttpWebResponse)req.GetResponse();
+					reader = new StreamReader(response.GetResponseStream(), enc);
 
 					sPostData = reader.ReadToEnd();
 
-					tmp.Close();
+					response.Close();
 					reader.Close();
 
 					//check if success
@@ -155,7 +146,7 @@ namespace ZalnoFen {
 							frmUpdate.Cancel();
 
 							//prompt
-							MsgBoxResult rslt = Interaction.MsgBox("There is a new version for this application. Would you like to download it now?", Microsoft.VisualBasic.MsgBoxStyle.YesNo, "New Version");
+							MsgBoxResult rslt = Interaction.MsgBox("There is a new version for this application. Would you like to download it now?", MsgBoxStyle.YesNo, "New Version");
 							if (rslt == MsgBoxResult.Yes) {
 								sData = sPostData;
 								System.Diagnostics.Process.Start(downloadLink.AbsoluteUri);
@@ -169,7 +160,7 @@ namespace ZalnoFen {
 							bSuccess = false;
 
 							//show error
-							mEx = new Exception(sPostData.ToString());
+							mEx = new Exception(sPostData);
 							throw mEx;
 						}
 					}
@@ -178,19 +169,14 @@ namespace ZalnoFen {
 					if (sPostData.Length > 0) {
 						bSuccess = false;
 
-						Interaction.MsgBox(sPostData, Microsoft.VisualBasic.MsgBoxStyle.Information);
+						Interaction.MsgBox(sPostData, MsgBoxStyle.Information);
 					}
 				} catch (Exception ex) {
-					ProjectData.SetProjectError(ex);
-					Exception exc = ex;
-
 					bSuccess = false;
-					mEx = exc;
+					mEx = ex;
 					if (reader != null) {
 						reader.Close();
 					}
-
-					ProjectData.ClearProjectError();
 				}
 			}
 		}
@@ -214,10 +200,10 @@ namespace ZalnoFen {
 			//valid app
 			if (appName.Length > 0 & appMajor > 0) {
 				//create web request
-				System.Net.HttpWebRequest req = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(lcUrl);
+				HttpWebRequest req = (HttpWebRequest)WebRequest.Create(lcUrl);
 
 				//write
-				sSend = "Name=" + System.Web.HttpUtility.UrlEncode(appName.ToString());
+				sSend = "Name=" + System.Web.HttpUtility.UrlEncode(appName);
 				sSend = sSend + "&Major=" + System.Web.HttpUtility.UrlEncode(appMajor.ToString());
 				sSend = sSend + "&Minor=" + System.Web.HttpUtility.UrlEncode(appMinor.ToString());
 				if (appRevision > 0) {
@@ -229,22 +215,22 @@ namespace ZalnoFen {
 
 				try {
 					//assign
-					((System.Net.HttpWebRequest)req).Method = "POST";
-					((System.Net.HttpWebRequest)req).ContentType = "application/x-www-form-urlencoded";
-					((System.Net.HttpWebRequest)req).ContentLength = sSend.Length;
+					req.Method = "POST";
+					req.ContentType = "application/x-www-form-urlencoded";
+					req.ContentLength = sSend.Length;
 
-					StreamWriter writer = new StreamWriter(((System.Net.HttpWebRequest)req).GetRequestStream());
+					StreamWriter writer = new StreamWriter(req.GetRequestStream());
 					writer.Write(sSend);
 					writer.Close();
 
 					//read
 					enc = Encoding.GetEncoding(1252);
-					System.Net.HttpWebResponse tmp = (System.Net.HttpWebResponse)((System.Net.HttpWebRequest)req).GetResponse();
-					reader = new StreamReader(tmp.GetResponseStream(), enc);
+					HttpWebResponse response = (HttpWebResponse)req.GetResponse();
+					reader = new StreamReader(response.GetResponseStream(), enc);
 
 					sPostData = reader.ReadToEnd();
 
-					tmp.Close();
+					response.Close();
 					reader.Close();
 
 					//check if success
@@ -258,7 +244,7 @@ namespace ZalnoFen {
 							bSuccess = false;
 
 							//show error
-							mEx = new Exception(sPostData.ToString());
+							mEx = new Exception(sPostData);
 							throw mEx;
 						}
 					}
@@ -267,15 +253,12 @@ namespace ZalnoFen {
 					if (sPostData.Length > 0) {
 						bSuccess = false;
 
-						mEx = new Exception(sPostData.ToString());
+						mEx = new Exception(sPostData);
 						throw mEx;
 					}
 				} catch (Exception ex) {
-					ProjectData.SetProjectError(ex);
-					Exception exc = ex;
-
 					bSuccess = false;
-					mEx = exc;
+					mEx = ex;
 					if (reader != null) {
 						reader.Close();
 					}

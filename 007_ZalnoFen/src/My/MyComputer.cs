@@ -1,5 +1,3 @@
-using System.Diagnostics;
-
 namespace ZalnoFen.My
 {
     [System.CodeDom.Compiler.GeneratedCodeAttribute("MyTemplate", "8.0.0.0"), System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)]
@@ -7,7 +5,7 @@ namespace ZalnoFen.My
     {
         [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)]
         [System.Diagnostics.DebuggerHiddenAttribute()]
-        public MyComputer() : base()
+        public MyComputer()
         {
         }
     }
