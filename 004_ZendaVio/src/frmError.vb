@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 
 Friend Class frmError
     Inherits System.Windows.Forms.Form
@@ -59,7 +58,7 @@ Friend Class frmError
 	''' The exception being reported. It must be set before Submit or Details is used, because both
 	''' read it.
 	''' </summary>
-	Friend sMessage As System.Exception
+	Friend exError As System.Exception
     Friend thrCheck As System.Threading.Thread
     <STAThread()> Public Shared Sub Main()
         ' Visual styles must be enabled before any control is created.
@@ -227,7 +226,7 @@ Friend Class frmError
         System.Windows.Forms.Application.DoEvents()
         ' The exception is handed over before the modal dialog opens. The buttons stay disabled
         ' until it closes.
-        frmDetails.DefInstance.sMessage = sMessage
+        frmDetails.DefInstance.exError = exError
         System.Windows.Forms.Application.DoEvents()
         frmDetails.DefInstance.ShowDialog()
         System.Windows.Forms.Application.DoEvents()
@@ -241,7 +240,6 @@ Friend Class frmError
         ' Starts as True so that only the failure paths below clear it. The UI thread reads it
         ' after the worker stops.
         bSuccess = True
-        Dim Out As New System.Web.HttpUtility
         Dim strError As String
 
         ' This runs on its own thread, so the form's controls are changed, and messages pumped, on
@@ -265,35 +263,35 @@ Friend Class frmError
         ' CREATE NEW WEBREQUEST BY CREATING AN INSTANCE OF THE HTTPWEBREQUEST OBJECT
         Dim objRequest As Net.HttpWebRequest = Net.WebRequest.Create(strURL)
 
-        Dim strAss As String
+        Dim strAssembly As String
         Dim strFunc As String
         ' Fields are filled from TargetSite first, then the inner exception's TargetSite, then
         ' Source. Each missing step falls back to "Uknown".
-        If sMessage.TargetSite Is Nothing Then
+        If exError.TargetSite Is Nothing Then
             strFunc = "Uknown"
-            If sMessage.InnerException Is Nothing OrElse sMessage.InnerException.TargetSite Is Nothing Then
-                If sMessage.Source Is Nothing Then
-                    strAss = "Uknown"
+            If exError.InnerException Is Nothing OrElse exError.InnerException.TargetSite Is Nothing Then
+                If exError.Source Is Nothing Then
+                    strAssembly = "Uknown"
                 Else
-                    strAss = sMessage.Source.ToString
+                    strAssembly = exError.Source.ToString
                 End If
             Else
-                strAss = sMessage.InnerException.TargetSite.DeclaringType.Assembly.FullName.ToString
+                strAssembly = exError.InnerException.TargetSite.DeclaringType.Assembly.FullName.ToString
             End If
         Else
-            strAss = sMessage.TargetSite.DeclaringType.Assembly.FullName.ToString
+            strAssembly = exError.TargetSite.DeclaringType.Assembly.FullName.ToString
             ' The Function field receives the type that reflected the failing method, not the
             ' method name.
-            strFunc = sMessage.TargetSite.ReflectedType.ToString
+            strFunc = exError.TargetSite.ReflectedType.ToString
         End If
 
         ' Each value is UrlEncoded so that "&" or "=" inside a message cannot split fields. For
         ' example, "a&b" is sent as "a%26b".
-        strError = "Name=" & System.Web.HttpUtility.UrlEncode(strAss)
+        strError = "Name=" & System.Web.HttpUtility.UrlEncode(strAssembly)
 
-        strError &= "&Message=" & System.Web.HttpUtility.UrlEncode(sMessage.Message.ToString)
+        strError &= "&Message=" & System.Web.HttpUtility.UrlEncode(exError.Message.ToString)
         strError &= "&Function=" & System.Web.HttpUtility.UrlEncode(strFunc)
-        strError &= "&Data=" & System.Web.HttpUtility.UrlEncode(GetSystemData(sMessage, Me))
+        strError &= "&Data=" & System.Web.HttpUtility.UrlEncode(GetSystemData(exError, Me))
 
         Try
             frmUpdate.UpdateMessage("Sending error information...")

@@ -26,7 +26,7 @@ Public Module mdlMain
     ''' Either argument may be Nothing, and that section is then left out. Each entry ends with a
     ''' blank line.
     ''' </summary>
-    Friend Function GetSystemData(ByVal sMessage As Exception, ByVal fForm As Object) As String
+    Friend Function GetSystemData(ByVal exError As Exception, ByVal fForm As Object) As String
 
         ' Any statement that fails, such as a property chain that reaches Nothing, is skipped, so
         ' the report keeps every line that could be built instead of stopping at the first
@@ -50,19 +50,19 @@ Public Module mdlMain
             GetSystemData = GetSystemData & "UserDescription: " & fForm.DefInstance.txtErrorLog.Text & vbCrLf & vbCrLf
         End If
 
-        If Not (sMessage Is Nothing) Then
+        If Not (exError Is Nothing) Then
 
-            GetSystemData = GetSystemData & "Message: " & sMessage.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "StackTrace: " & sMessage.StackTrace.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "TargetSite.DeclaringType.Assembly.ImageRuntimeVersion: " & sMessage.TargetSite.DeclaringType.Assembly.ImageRuntimeVersion.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "TargetSite.DeclaringType.Assembly.FullName: " & sMessage.TargetSite.DeclaringType.Assembly.FullName.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "TargetSite.DeclaringType.Module.FullyQualifiedName: " & sMessage.TargetSite.DeclaringType.Module.FullyQualifiedName.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "TargetSite.IsFinal: " & sMessage.TargetSite.IsFinal.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "TargetSite.MemberType: " & sMessage.TargetSite.MemberType.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "TargetSite.ReflectedType: " & sMessage.TargetSite.ReflectedType.ToString & vbCrLf & vbCrLf
-            GetSystemData = GetSystemData & "TargetSite.Attributes: " & sMessage.TargetSite.Attributes.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "Message: " & exError.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "StackTrace: " & exError.StackTrace.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "TargetSite.DeclaringType.Assembly.ImageRuntimeVersion: " & exError.TargetSite.DeclaringType.Assembly.ImageRuntimeVersion.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "TargetSite.DeclaringType.Assembly.FullName: " & exError.TargetSite.DeclaringType.Assembly.FullName.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "TargetSite.DeclaringType.Module.FullyQualifiedName: " & exError.TargetSite.DeclaringType.Module.FullyQualifiedName.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "TargetSite.IsFinal: " & exError.TargetSite.IsFinal.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "TargetSite.MemberType: " & exError.TargetSite.MemberType.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "TargetSite.ReflectedType: " & exError.TargetSite.ReflectedType.ToString & vbCrLf & vbCrLf
+            GetSystemData = GetSystemData & "TargetSite.Attributes: " & exError.TargetSite.Attributes.ToString & vbCrLf & vbCrLf
 
-            objCurrentException = sMessage.InnerException
+            objCurrentException = exError.InnerException
 
             ' Walks the whole InnerException chain, outermost first, so a report for A wrapping B
             ' wrapping C has blocks (1) for B and (2) for C.
@@ -127,7 +127,7 @@ Public Module mdlMain
         frmError.DefInstance.cmdDetails.Enabled = False 'Disable the advanced options capability
 
         If Not (ex Is Nothing) Then 'Show the exception details in the error form
-            frmError.DefInstance.sMessage = ex
+            frmError.DefInstance.exError = ex
             frmError.DefInstance.Text = ex.Source & " error!"
             frmError.DefInstance.lblErrorMessage.Text = ex.Message & ""
             frmError.DefInstance.cmdDetails.Enabled = True
@@ -138,15 +138,15 @@ Public Module mdlMain
                 ' The ErrObject is turned into an Exception so that both paths fill the form the
                 ' same way.
                 ex = er.GetException()
-                frmError.DefInstance.sMessage = ex
+                frmError.DefInstance.exError = ex
                 frmError.DefInstance.Text = ex.Source & " error!"
                 frmError.DefInstance.lblErrorMessage.Text = ex.Message & ""
                 frmError.DefInstance.cmdDetails.Enabled = True
                 frmError.DefInstance.Show()
             Else 'No message found
-                ' The form instance is shared, so clearing sMessage stops an exception from an
+                ' The form instance is shared, so clearing exError stops an exception from an
                 ' earlier call from staying attached.
-                frmError.DefInstance.sMessage = Nothing
+                frmError.DefInstance.exError = Nothing
                 frmError.DefInstance.Text = "Bramezo Systems Error Handler"
                 frmError.DefInstance.lblErrorMessage.Text = "No error found!"
                 frmError.DefInstance.Show()
@@ -239,7 +239,7 @@ Public Module mdlMain
     Public Sub UnhandledExceptionHandler(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
 
         'Assign and notify the user that an error occurred in the application
-        frmError.DefInstance.sMessage = e.Exception
+        frmError.DefInstance.exError = e.Exception
         NotifyErrorMessage(e.Exception)
 
     End Sub

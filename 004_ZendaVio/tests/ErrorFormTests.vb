@@ -63,7 +63,7 @@ Public Class ErrorFormTests
         Assert.Equal("Bramezo Systems Error Handler", frmError.DefInstance.Text)
         Assert.Equal("No error found!", frmError.DefInstance.lblErrorMessage.Text)
         Assert.False(frmError.DefInstance.cmdDetails.Enabled)
-        Assert.Null(frmError.DefInstance.sMessage)
+        Assert.Null(frmError.DefInstance.exError)
     End Sub
 
     <Fact>

@@ -15,7 +15,7 @@ Friend Class frmDetails
     ''' Exception to report; set it before the form loads, because while it is Nothing the text box
     ''' stays empty.
     ''' </summary>
-    Friend sMessage As Exception
+    Friend exError As Exception
 
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
 		MyBase.New()
@@ -93,7 +93,7 @@ Friend Class frmDetails
     End Sub
 
     ''' <summary>
-    ''' Called from Load, so sMessage must already be set when the form is shown.
+    ''' Called from Load, so exError must already be set when the form is shown.
     ''' </summary>
     Friend Sub LoadData()
 
@@ -102,19 +102,19 @@ Friend Class frmDetails
         On Error Resume Next
 
         ' Load With Exception Details
-        If Not sMessage Is Nothing Then
+        If Not exError Is Nothing Then
 
             ' Exception.ToString includes the type, the message and the exception's own stack
             ' trace.
-            txtDetails.Text = "Message: " + sMessage.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "StackTrace: " + sMessage.StackTrace.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "TargetSite.DeclaringType.Assembly.ImageRuntimeVersion: " + sMessage.TargetSite.DeclaringType.Assembly.ImageRuntimeVersion.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "TargetSite.DeclaringType.Assembly.FullName: " + sMessage.TargetSite.DeclaringType.Assembly.FullName.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "TargetSite.DeclaringType.Module.FullyQualifiedName: " + sMessage.TargetSite.DeclaringType.Module.FullyQualifiedName.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "TargetSite.IsFinal: " + sMessage.TargetSite.IsFinal.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "TargetSite.MemberType: " + sMessage.TargetSite.MemberType.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "TargetSite.ReflectedType: " + sMessage.TargetSite.ReflectedType.ToString() + vbNewLine + vbNewLine
-            txtDetails.Text = txtDetails.Text + "TargetSite.Attributes: " + sMessage.TargetSite.Attributes.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = "Message: " + exError.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "StackTrace: " + exError.StackTrace.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "TargetSite.DeclaringType.Assembly.ImageRuntimeVersion: " + exError.TargetSite.DeclaringType.Assembly.ImageRuntimeVersion.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "TargetSite.DeclaringType.Assembly.FullName: " + exError.TargetSite.DeclaringType.Assembly.FullName.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "TargetSite.DeclaringType.Module.FullyQualifiedName: " + exError.TargetSite.DeclaringType.Module.FullyQualifiedName.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "TargetSite.IsFinal: " + exError.TargetSite.IsFinal.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "TargetSite.MemberType: " + exError.TargetSite.MemberType.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "TargetSite.ReflectedType: " + exError.TargetSite.ReflectedType.ToString() + vbNewLine + vbNewLine
+            txtDetails.Text = txtDetails.Text + "TargetSite.Attributes: " + exError.TargetSite.Attributes.ToString() + vbNewLine + vbNewLine
             txtDetails.Text = txtDetails.Text + "System.Environment.CommandLine: " + System.Environment.CommandLine.ToString() + vbNewLine + vbNewLine
             txtDetails.Text = txtDetails.Text + "System.Environment.CurrentDirectory: " + System.Environment.CurrentDirectory.ToString() + vbNewLine + vbNewLine
             txtDetails.Text = txtDetails.Text + "System.Environment.HasShutdownStarted: " + System.Environment.HasShutdownStarted.ToString() + vbNewLine + vbNewLine
