@@ -55,16 +55,16 @@ Partial Public Class CFormMain
     ''' </summary>
     Private Function GetCommand() As Integer
         If m_cContext.Checked Then
-            Return 1
+            Return CRoboHelpAPI.CSH_DISPLAY_CONTEXT
         ElseIf m_cIndex.Checked Then
-            Return 3
+            Return CRoboHelpAPI.CSH_DISPLAY_INDEX
         ElseIf m_cTOC.Checked Then
-            Return 2
+            Return CRoboHelpAPI.CSH_DISPLAY_TOC
         ElseIf m_cSearch.Checked Then
-            Return 4
+            Return CRoboHelpAPI.CSH_DISPLAY_SEARCH
         End If
 
-        Return 1
+        Return CRoboHelpAPI.CSH_DISPLAY_CONTEXT
     End Function
 
     Private Sub m_cShowHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_cShowHelp.Click

@@ -272,7 +272,7 @@ End Class
 			End If
 
 			' URL is accessible from diff applications so check for it before WebHelp
-			If IsEnterpiseHelp(strHelpURL) Then
+			If IsEnterpriseHelp(strHelpURL) Then
 
 				If ShowEnterpriseHelp(hParent, strHelpURL, nCommand, nData) Then
 					Return True
@@ -341,7 +341,7 @@ End Class
 			Return (String.Compare(strExt, ".chm", True) = 0)
 		End Function
 
-		Private Function IsEnterpiseHelp(strHelpURL As String) As Boolean
+		Private Function IsEnterpriseHelp(strHelpURL As String) As Boolean
 			Dim strExt As String
 
 			strExt = GetURLExt(strHelpURL)
@@ -498,7 +498,7 @@ End Class
 
 			Dim bRetVal As Boolean = False
 
-			Dim hWnd As Integer = 0
+			Dim hInternet As Integer = 0
 			Dim hUrl As Integer = 0
 
 			Dim nStatus As Integer = 0
@@ -509,12 +509,12 @@ End Class
 				' Prepare to check the URL
 
 
-				hWnd = CWin32API.InternetOpen("", 0, "", "", 0)
-				hUrl = CWin32API.InternetOpenUrl(hWnd, strURL, "", 0, 0, 0)
+				hInternet = CWin32API.InternetOpen("", 0, "", "", 0)
+				hUrl = CWin32API.InternetOpenUrl(hInternet, strURL, "", 0, 0, 0)
 				' Byte size of the Integer that receives the numeric status code.
 				nStatusSize = 4
 				' &H20000013 = HTTP_QUERY_STATUS_CODE Or HTTP_QUERY_FLAG_NUMBER
-				If hWnd <> 0 And hUrl <> 0 And CWin32API.HttpQueryInfo(hUrl, &H20000013, nStatus, nStatusSize, nStatusIndex) Then
+				If hInternet <> 0 And hUrl <> 0 And CWin32API.HttpQueryInfo(hUrl, &H20000013, nStatus, nStatusSize, nStatusIndex) Then
 					bRetVal = (nStatus < 400)
 				End If
 			Catch
@@ -523,7 +523,7 @@ End Class
 
 			' Placed after the Try so both handles are released on every path.
 			CWin32API.InternetCloseHandle(hUrl)
-			CWin32API.InternetCloseHandle(hWnd)
+			CWin32API.InternetCloseHandle(hInternet)
 
 			Return bRetVal
 
