@@ -1,8 +1,5 @@
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
-Imports System.Drawing.Imaging
-
-Imports System.Drawing.Text
 
 Public Class ProgressBar
     Inherits Control
@@ -16,20 +13,20 @@ Public Class ProgressBar
         Dim DrawBar1 As Boolean = True
         Dim DrawBar2 As Boolean = True
         Dim DrawRemaining As Boolean = True
-        Dim Reaction As Rectangle
+        Dim Frame As Rectangle
         If m_LayOut = LayoutType.Horizontal Then
 
             ' A 1-pixel pen draws one pixel past a rectangle's right and bottom edges, so the
             ' outline rectangle is one smaller than the control to stay inside it.
-            Reaction = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
+            Frame = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
 
-            Bar1.Y = Reaction.Y
-            Bar2.Y = Reaction.Y
-            Remaining.Y = Reaction.Y
+            Bar1.Y = Frame.Y
+            Bar2.Y = Frame.Y
+            Remaining.Y = Frame.Y
 
-            Bar2.Height = Reaction.Height
-            Bar1.Height = Reaction.Height
-            Remaining.Height = Reaction.Height
+            Bar2.Height = Frame.Height
+            Bar1.Height = Frame.Height
+            Remaining.Height = Frame.Height
 
 
             ' The lower value always starts at the origin, and the higher value's segment covers
@@ -38,13 +35,13 @@ Public Class ProgressBar
             ' 60), and Remaining is 44 wide.
             If m_Bar1EndNum > m_Bar2EndNum Then
 
-                Bar2.X = Reaction.X
+                Bar2.X = Frame.X
                 If Not m_Bar2EndNum <= 0 Then
                     ' The Double quotient is rounded to the nearest integer (ties to even) when
                     ' stored in the Integer width. Example: a 150-pixel control gives
-                    ' Reaction.Width 149, and with MaxValue 100 and Bar2EndValue 30, 1.49 * 30 =
+                    ' Frame.Width 149, and with MaxValue 100 and Bar2EndValue 30, 1.49 * 30 =
                     ' 44.7 becomes 45.
-                    Bar2.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * m_Bar2EndNum)
+                    Bar2.Width = Math.Max(1, (Frame.Width / m_MaxNum) * m_Bar2EndNum)
                 Else
                     ' A zero-sized rectangle makes the LinearGradientBrush constructor throw, and
                     ' brushes are built even for hidden parts, so a hidden part keeps a 1-pixel
@@ -60,7 +57,7 @@ Public Class ProgressBar
                 End If
 
                 If Not m_Bar1EndNum - m_Bar2EndNum <= 0 Then
-                    Bar1.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * (m_Bar1EndNum - m_Bar2EndNum))
+                    Bar1.Width = Math.Max(1, (Frame.Width / m_MaxNum) * (m_Bar1EndNum - m_Bar2EndNum))
                 Else
                     Bar1.Width = 1
                     DrawBar1 = False
@@ -73,16 +70,16 @@ Public Class ProgressBar
                 ' Each segment is rounded separately, so their sum can reach or pass the track
                 ' width. In that case the remaining area is hidden rather than given a zero or
                 ' negative width.
-                If Reaction.Width - (Bar1.Width + Bar1.X) > 0 Then
-                    Remaining.Width = Reaction.Width - (Bar1.Width + Bar1.X)
+                If Frame.Width - (Bar1.Width + Bar1.X) > 0 Then
+                    Remaining.Width = Frame.Width - (Bar1.Width + Bar1.X)
                 Else
                     Remaining.Width = 1
                     DrawRemaining = False
                 End If
             Else
-                Bar1.X = Reaction.X
+                Bar1.X = Frame.X
                 If Not m_Bar1EndNum <= 0 Then
-                    Bar1.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * m_Bar1EndNum)
+                    Bar1.Width = Math.Max(1, (Frame.Width / m_MaxNum) * m_Bar1EndNum)
                 Else
                     Bar1.Width = 1
                     DrawBar1 = False
@@ -93,7 +90,7 @@ Public Class ProgressBar
                     Bar2.X = 0
                 End If
                 If Not m_Bar2EndNum - m_Bar1EndNum <= 0 Then
-                    Bar2.Width = Math.Max(1, (Reaction.Width / m_MaxNum) * (m_Bar2EndNum - m_Bar1EndNum))
+                    Bar2.Width = Math.Max(1, (Frame.Width / m_MaxNum) * (m_Bar2EndNum - m_Bar1EndNum))
                 Else
                     Bar2.Width = 1
                     DrawBar2 = False
@@ -103,8 +100,8 @@ Public Class ProgressBar
                 Else
                     Remaining.X = Bar2.X
                 End If
-                If Reaction.Width - Remaining.X > 0 Then
-                    Remaining.Width = Reaction.Width - Remaining.X
+                If Frame.Width - Remaining.X > 0 Then
+                    Remaining.Width = Frame.Width - Remaining.X
                 Else
                     Remaining.Width = 1
                     DrawRemaining = False
@@ -114,18 +111,18 @@ Public Class ProgressBar
 
         Else
 
-            Reaction = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
+            Frame = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
 
-            Bar1.X = Reaction.X
-            Bar2.X = Reaction.X
-            Remaining.X = Reaction.X
+            Bar1.X = Frame.X
+            Bar2.X = Frame.X
+            Remaining.X = Frame.X
 
-            Bar2.Width = Reaction.Width
-            Bar1.Width = Reaction.Width
-            Remaining.Width = Reaction.Width
+            Bar2.Width = Frame.Width
+            Bar1.Width = Frame.Width
+            Remaining.Width = Frame.Width
 
             If m_Bar1EndNum > m_Bar2EndNum Then
-                Bar2.Y = Reaction.Y
+                Bar2.Y = Frame.Y
                 If Not m_Bar2EndNum <= 0 Then
                     Bar2.Height = m_Bar2EndNum
                 Else
@@ -156,7 +153,7 @@ Public Class ProgressBar
                     DrawRemaining = False
                 End If
             Else
-                Bar1.Y = Reaction.Y
+                Bar1.Y = Frame.Y
                 If Not m_Bar1EndNum <= 0 Then
                     Bar1.Height = m_Bar1EndNum
                 Else
@@ -188,25 +185,23 @@ Public Class ProgressBar
             End If
 
 
-            Dim BigSize As Rectangle
-            BigSize = Me.Bounds
-            Reaction.Width = BigSize.Width - 1
+            Frame.Width = Me.Bounds.Width - 1
 
             ' Positions are in value units too, so they are scaled alike.
-            Bar1.Y = (Reaction.Height / m_MaxNum) * Bar1.Y
-            Bar2.Y = (Reaction.Height / m_MaxNum) * Bar2.Y
-            Remaining.Y = (Reaction.Height / m_MaxNum) * Remaining.Y
-            ' Only parts that will be drawn are scaled by Reaction.Height / MaxValue. The 1-pixel
+            Bar1.Y = (Frame.Height / m_MaxNum) * Bar1.Y
+            Bar2.Y = (Frame.Height / m_MaxNum) * Bar2.Y
+            Remaining.Y = (Frame.Height / m_MaxNum) * Remaining.Y
+            ' Only parts that will be drawn are scaled by Frame.Height / MaxValue. The 1-pixel
             ' placeholders for hidden parts keep their size so brush creation still gets a
             ' non-empty rectangle.
             If DrawBar1 Then
-                Bar1.Height = Math.Max(1, (Reaction.Height / m_MaxNum) * Bar1.Height)
+                Bar1.Height = Math.Max(1, (Frame.Height / m_MaxNum) * Bar1.Height)
             End If
             If DrawBar2 Then
-                Bar2.Height = Math.Max(1, (Reaction.Height / m_MaxNum) * Bar2.Height)
+                Bar2.Height = Math.Max(1, (Frame.Height / m_MaxNum) * Bar2.Height)
             End If
             If DrawRemaining Then
-                Remaining.Height = Math.Max(1, (Reaction.Height / m_MaxNum) * Remaining.Height)
+                Remaining.Height = Math.Max(1, (Frame.Height / m_MaxNum) * Remaining.Height)
             End If
         End If
 
@@ -293,7 +288,7 @@ Public Class ProgressBar
         If Me.BorderStyle = BorderStyle.FixedSingle Then
             Dim BarPen As Pen
             BarPen = New Pen(m_BorderColor)
-            e.Graphics.DrawRectangle(BarPen, Reaction)
+            e.Graphics.DrawRectangle(BarPen, Frame)
             BarPen.Dispose()
         End If
 

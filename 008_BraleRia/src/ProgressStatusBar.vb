@@ -215,8 +215,8 @@ Public Class ProgressStatusBar : Inherits StatusBar
 		Else
 			' Measuring a sample with tall and descending letters gives one line height for any
 			' text. Height 21 minus 15 gives YT = 3.
-			Dim YT As Integer = CInt(CInt(CSng((sbdevent.Bounds.Height) _
-			- sbdevent.Graphics.MeasureString("AWXZqypjg", sbdevent.Font).Height)) / 2)
+			Dim YT As Integer = CInt(CInt(sbdevent.Bounds.Height _
+			- sbdevent.Graphics.MeasureString("AWXZqypjg", sbdevent.Font).Height) / 2)
 
 			' In VB, Nothing compares equal to "", so both empty and null text skip drawing.
 			If sbdevent.Panel.Text <> "" Then
