@@ -1,11 +1,12 @@
 Imports System.Xml, System.IO
 Imports WelviLin
 Imports PriviTor.mdlMain
+Imports RoboHelp.RoboHelpAPI
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "   Stuff"
+#Region "   Open File"
 
     ''' <summary>
     ''' This adds the file's top-level nodes to the tree without clearing it, so a second call
@@ -44,7 +45,7 @@ Partial Public Class frmMain
 
 #End Region
 
-#Region "   Help"
+#Region "   Painting"
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         If Me._backBuffer Is Nothing Then
@@ -91,42 +92,41 @@ Partial Public Class frmMain
 #Region "   Help and Resources Menu"
 
     ''' <summary>
-    ''' CurrentHelp picks the topic passed as the display argument. The same online keyword and
+    ''' CurrentHelp picks the topic passed as the context ID. The same online keyword and
     ''' local chm are passed each time, so one call covers both online and offline help.
     ''' </summary>
     Public Sub mnuHelpDynamic_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelpDynamic.Click
         'Key code.. to access help..
         Dim RoboHelp As New RoboHelp.RoboHelpAPI.CRoboHelpAPI
-        Dim iVersion As Integer = 1
-        Dim iDisplay As Integer = 1
-        Dim sKeyWord As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
+        Dim iCommand As Integer = CRoboHelpAPI.CSH_DISPLAY_CONTEXT
+        Dim iContextID As Integer = 1
+        Dim sHelpURL As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
         Dim sPath As String = QualifyPath(Application.StartupPath) & "PriviTor_Help.chm"
-        iVersion = 1
         Select Case CurrentHelp
             Case HelpEnum.Default
-                iDisplay = 1 'Shows full index (not just through keyword anymore!)
-                iVersion = 2
+                iContextID = 1 'Shows full index (not just through keyword anymore!)
+                iCommand = CRoboHelpAPI.CSH_DISPLAY_TOC
             Case HelpEnum.CredForm
-                iDisplay = 2
+                iContextID = 2
             Case HelpEnum.DataBox
-                iDisplay = 3
+                iContextID = 3
             Case HelpEnum.FindForm
-                iDisplay = 4
+                iContextID = 4
             Case HelpEnum.MainForm
-                iDisplay = 5
+                iContextID = 5
             Case HelpEnum.OptionsForm
-                iDisplay = 6
+                iContextID = 6
             Case HelpEnum.ProjectTree
-                iDisplay = 7
+                iContextID = 7
             Case HelpEnum.ProxyForm
-                iDisplay = 8
+                iContextID = 8
             Case HelpEnum.SettingsForm
-                iDisplay = 9
+                iContextID = 9
             Case HelpEnum.URLForm
-                iDisplay = 10
+                iContextID = 10
         End Select
-        RoboHelp.RH_AssociateOfflineHelp(sKeyWord, sPath)
-        RoboHelp.RH_ShowHelp(0, sKeyWord, iVersion, iDisplay)
+        RoboHelp.RH_AssociateOfflineHelp(sHelpURL, sPath)
+        RoboHelp.RH_ShowHelp(0, sHelpURL, iCommand, iContextID)
     End Sub
 
     ''' <summary>
@@ -143,32 +143,32 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub mnuHelpContent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpContent.Click
         Dim RoboHelp As New RoboHelp.RoboHelpAPI.CRoboHelpAPI
-        Dim iVersion As Integer = 2
-        Dim iDisplay As Integer = 1
-        Dim sKeyWord As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
+        Dim iCommand As Integer = CRoboHelpAPI.CSH_DISPLAY_TOC
+        Dim iContextID As Integer = 1
+        Dim sHelpURL As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
         Dim sPath As String = QualifyPath(Application.StartupPath) & "PriviTor_Help.chm"
-        RoboHelp.RH_AssociateOfflineHelp(sKeyWord, sPath)
-        RoboHelp.RH_ShowHelp(0, sKeyWord, iVersion, iDisplay)
+        RoboHelp.RH_AssociateOfflineHelp(sHelpURL, sPath)
+        RoboHelp.RH_ShowHelp(0, sHelpURL, iCommand, iContextID)
     End Sub
 
     Private Sub mnuHelpIndex_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpIndex.Click
         Dim RoboHelp As New RoboHelp.RoboHelpAPI.CRoboHelpAPI
-        Dim iVersion As Integer = 3
-        Dim iDisplay As Integer = 1
-        Dim sKeyWord As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
+        Dim iCommand As Integer = CRoboHelpAPI.CSH_DISPLAY_INDEX
+        Dim iContextID As Integer = 1
+        Dim sHelpURL As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
         Dim sPath As String = QualifyPath(Application.StartupPath) & "PriviTor_Help.chm"
-        RoboHelp.RH_AssociateOfflineHelp(sKeyWord, sPath)
-        RoboHelp.RH_ShowHelp(0, sKeyWord, iVersion, iDisplay)
+        RoboHelp.RH_AssociateOfflineHelp(sHelpURL, sPath)
+        RoboHelp.RH_ShowHelp(0, sHelpURL, iCommand, iContextID)
     End Sub
 
     Private Sub mnuHelpSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpSearch.Click
         Dim RoboHelp As New RoboHelp.RoboHelpAPI.CRoboHelpAPI
-        Dim iVersion As Integer = 4
-        Dim iDisplay As Integer = 1
-        Dim sKeyWord As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
+        Dim iCommand As Integer = CRoboHelpAPI.CSH_DISPLAY_SEARCH
+        Dim iContextID As Integer = 1
+        Dim sHelpURL As String = "http://www.softwarehouse.example/Redirect.asp?app=PriviTor&site=Help&id=1"
         Dim sPath As String = QualifyPath(Application.StartupPath) & "PriviTor_Help.chm"
-        RoboHelp.RH_AssociateOfflineHelp(sKeyWord, sPath)
-        RoboHelp.RH_ShowHelp(0, sKeyWord, iVersion, iDisplay)
+        RoboHelp.RH_AssociateOfflineHelp(sHelpURL, sPath)
+        RoboHelp.RH_ShowHelp(0, sHelpURL, iCommand, iContextID)
     End Sub
     Private Sub mnuHelpUpdates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpUpdates.Click
         CheckForUpdates(False)
@@ -251,8 +251,8 @@ Partial Public Class frmMain
                     sURL = sURL & "," & sData(0, i) & "|" & sData(1, i)
                 End If
             Next
-            Dim bGoo() As Byte = TextToBinary(sURL)
-            sDLink = BinaryToHex(bGoo)
+            Dim bWords() As Byte = TextToBinary(sURL)
+            sDLink = BinaryToHex(bWords)
             Application.DoEvents()
             sURL = "http://www.softwarehouse.example/PriviTor/Ad.aspx?d=" & sDLink
         Else

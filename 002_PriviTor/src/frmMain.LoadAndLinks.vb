@@ -5,18 +5,11 @@ Imports System.Windows
 Imports System.Xml
 Imports Microsoft.Win32
 Imports BramezoRegKey
-Imports SelneTix.mdlWeb
 Imports ZendaVio.mdlMain
-Imports ValviVo.ValviVo
-Imports ValviVo.MenuProvider
 Imports WelviLin.mdlData
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
-
-#Region " Windows Form Designer generated code "
-
-#End Region
 
     Private Sub frmMain_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         CurrentHelp = HelpEnum.MainForm
@@ -24,8 +17,7 @@ Partial Public Class frmMain
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pnlURL.Height = tspMain.Height
-        Dim x As New ValviVo.ToolStripRenderer()
-        tspMain.Renderer = x
+        tspMain.Renderer = New ValviVo.ToolStripRenderer()
         AddHandler Application.ThreadException, AddressOf ZendaVio.mdlMain.UnhandledExceptionHandler
         MenuProvider.Hook(Me)
         Application.DoEvents()

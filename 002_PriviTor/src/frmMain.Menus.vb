@@ -266,9 +266,9 @@ Partial Public Class frmMain
 
         xE = xD.CreateElement("Node")
 
-        Dim uui As URLItem = tNode.Tag
+        Dim ui As URLItem = tNode.Tag
         ' A link not crawled yet has no data, and is saved with none.
-        If uui.Data IsNot Nothing Then xE.InnerText = WelviLin.mdlData.BinaryToHex(uui.Data)
+        If ui.Data IsNot Nothing Then xE.InnerText = WelviLin.mdlData.BinaryToHex(ui.Data)
 
         xA = xD.CreateAttribute("Name")
         xA.Value = tNode.Text
@@ -276,11 +276,11 @@ Partial Public Class frmMain
 
         xA = xD.CreateAttribute("URL")
         ' Concatenating with "" turns a missing URL into an empty attribute value.
-        xA.Value = uui.URL & ""
+        xA.Value = ui.URL & ""
         xE.Attributes.Append(xA)
 
         xA = xD.CreateAttribute("ContentType")
-        xA.Value = uui.ContentType & ""
+        xA.Value = ui.ContentType & ""
         xE.Attributes.Append(xA)
 
         For Each tn As TreeNode In tNode.Nodes
@@ -452,8 +452,8 @@ Partial Public Class frmMain
 
                 ' The selected entry's downloaded bytes are copied to the file in 256-byte chunks.
                 Dim mFile As FileStream = New FileStream(sNewFile, FileMode.Create)
-                Dim ms As URLItem = CType(tvwList.SelectedNode.Tag, URLItem)
-                Dim mData As MemoryStream = New MemoryStream(ms.Data)
+                Dim ui As URLItem = CType(tvwList.SelectedNode.Tag, URLItem)
+                Dim mData As MemoryStream = New MemoryStream(ui.Data)
 
                 Dim lDataSize As Long = mData.Length
                 Dim bRead As Byte() = New Byte(256) {}

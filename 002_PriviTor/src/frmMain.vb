@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports CydeRex.Win32
 Imports ZendaVio
 
 Partial Public Class frmMain

@@ -11,15 +11,15 @@ Public Class frmSplash
         For i = 0 To 9
             ' Only Add_0 to Add_9 are removed; On Error Resume Next skips any that cannot be
             ' deleted.
-            Dim FnT As New System.IO.FileInfo(System.IO.Path.GetTempPath & "\PriviTor\Add_" & i & ".html")
-            If FnT.Exists Then FnT.Delete()
+            Dim fTemp As New System.IO.FileInfo(System.IO.Path.GetTempPath & "\PriviTor\Add_" & i & ".html")
+            If fTemp.Exists Then fTemp.Delete()
         Next
     End Sub
 
     Private Sub frmSplash_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim LblSize As System.Drawing.Graphics
+        Dim gr As System.Drawing.Graphics
         Dim EmptyPic As New PictureBox
-        LblSize = EmptyPic.CreateGraphics
+        gr = EmptyPic.CreateGraphics
         'set our visual stiles on
         Application.EnableVisualStyles()
         Application.DoEvents()
@@ -36,21 +36,21 @@ Public Class frmSplash
         lblVersion.Text = "Version: " & GetAssemblyInfo.AppData.Version.Major & "." _
             & GetAssemblyInfo.AppData.Version.Minor & "." & GetAssemblyInfo.AppData.Version.Build
         ' Sizing the label to its measured text lets pctSplash sit directly below it.
-        lblVersion.Height = CInt(LblSize.MeasureString(lblVersion.Text, lblVersion.Font).Height)
+        lblVersion.Height = CInt(gr.MeasureString(lblVersion.Text, lblVersion.Font).Height)
         pctSplash.Top = lblVersion.Top + lblVersion.Height
         pctSplash.Left = 8
         ' Centres pctBramezo across the image width plus 16 pixels of margin.
         pctBramezo.Left = CInt((pctSplash.Image.Width + 16 - pctBramezo.Width) / 2)
         pctBramezo.Top = pctSplash.Top + pctSplash.Height + 4
-        Dim Dm As Integer
-        ' Dm is client size minus outer size, minus the border, so subtracting it adds the border
-        ' back. Example: client 129, outer 135 gives Dm -6.
-        Dm = Me.ClientSize.Width - Me.Width
-        Me.Width = pctSplash.Image.Width + 16 - Dm
-        Dm = Me.ClientSize.Height - Me.Height
-        Me.Height = pctBramezo.Top + pctBramezo.Height + 8 - Dm
+        Dim nBorder As Integer
+        ' nBorder is client size minus outer size, minus the border, so subtracting it adds the
+        ' border back. Example: client 129, outer 135 gives nBorder -6.
+        nBorder = Me.ClientSize.Width - Me.Width
+        Me.Width = pctSplash.Image.Width + 16 - nBorder
+        nBorder = Me.ClientSize.Height - Me.Height
+        Me.Height = pctBramezo.Top + pctBramezo.Height + 8 - nBorder
         Application.DoEvents()
-        LblSize.Dispose()
+        gr.Dispose()
         EmptyPic.Dispose()
     End Sub
 
