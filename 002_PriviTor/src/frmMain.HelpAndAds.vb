@@ -92,7 +92,7 @@ Partial Public Class frmMain
 #Region "   Help and Resources Menu"
 
     ''' <summary>
-    ''' CurrentHelp picks the topic passed as the context ID. The same online keyword and
+    ''' CurrentHelp picks the topic passed as the context ID. The same online address and
     ''' local chm are passed each time, so one call covers both online and offline help.
     ''' </summary>
     Public Sub mnuHelpDynamic_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelpDynamic.Click
