@@ -252,6 +252,10 @@ Partial Public Class frmMain
         ' hidden main form. Disposing it before End keeps their finalizers from laying out the splash
         ' after its pictures are freed.
         frmSplash.Dispose()
+        ' The dialogs shown with this form as owner keep it, and own the message boxes they show;
+        ' disposing them lets go of both before this form's fonts are freed.
+        frmURL.Dispose()
+        frmOptions.Dispose()
         End
     End Sub
 
